@@ -443,14 +443,14 @@ Public Class Form1
     End Sub
 
     Private Sub PictureBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox1.Click
-        pictureboxanimate()
+        pictureboxanimate(PictureBox1)
     End Sub
 
     Private Sub ListBox1_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox1.SizeChanged
         Me.Refresh()
     End Sub
 
-    Private Sub pictureboxanimate()
+    Friend Shared Sub pictureboxanimate(ByVal PictureBox1 As PictureBox)
         Dim curfile, tempitem As String
         Dim curpos, visitcount As Long
         Dim curcount As Integer
@@ -570,7 +570,7 @@ gohere:
     End Sub
 
     Private Sub Form1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Click
-        pictureboxanimate()
+        pictureboxanimate(PictureBox1)
     End Sub
 
 End Class

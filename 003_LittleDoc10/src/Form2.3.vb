@@ -7,7 +7,6 @@ Partial Public Class Form2
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
 
-        If Label4.Text = "Response To Edit" Then
             Dim curdat As String
             Dim seg As String
             Dim ii As Integer
@@ -35,6 +34,7 @@ Partial Public Class Form2
             Dim message As String
             Dim style1 As Microsoft.VisualBasic.MsgBoxStyle
             Dim title1 As String
+        If Label4.Text = "Response To Edit" Then
             '*********************************************************************
             'completion of edit proceedure starts here
 

@@ -1,0 +1,2 @@
+"Write to us"
+"support@software.example"

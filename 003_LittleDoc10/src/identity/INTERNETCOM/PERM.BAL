@@ -1,0 +1,2 @@
+"Visit our web site"
+"http://www.software.example/"

@@ -1,0 +1,2 @@
+"Play a sound"
+"identity\showme.wav"

@@ -1,0 +1,2 @@
+"First Name"
+"Last Name"

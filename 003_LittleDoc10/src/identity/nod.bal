@@ -1,0 +1,8 @@
+"Getting Started"
+"INTERNETCOM"
+"EMAILCOM"
+"COMMANDFILE"
+"SOUNDCOM"
+"blank"
+"animate"
+"commandfile"
