@@ -3,7 +3,8 @@
 # paths and pieces work under Mono here.
 #   host.sh calmind DIR     the Startup folder DIR/Startup named by the registry value
 #                           Shell Folders\Startup, the shortcuts calmind.lnk and calmindst.lnk,
-#                           and the queue files' other spellings (Windows names ignore case).
+#                           the queue files' other spellings (Windows names ignore case), and
+#                           the Desktop folder where the file dialog opens.
 #   host.sh littledoc DIR   the other spellings of identity, COMMANDFILE and PERM.BAL, drive C:
 #                           for the trial files, the names Image.FromFile opens for the logo
 #                           frames, and the browser (IExplore.exe).
@@ -14,7 +15,7 @@ dir=$(cd "$2" && pwd)
 cd "$dir"
 case $1 in
 calmind)
-    mkdir -p Startup
+    mkdir -p Startup "$HOME/Desktop"
     csharp -e "Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\Microsoft\\Windows\\CurrentVersion\\Explorer\\Shell Folders\").SetValue(\"Startup\", @\"$dir/Startup\");"
     for f in calmind.lnk calmindst.lnk; do
         sed "s|PROGRAM_FOLDER|$dir|" "$stubs/$f" > "$f" && chmod +x "$f"
