@@ -4,11 +4,14 @@
 #   host.sh calmind DIR     the Startup folder DIR/Startup named by the registry value
 #                           Shell Folders\Startup, the shortcuts calmind.lnk and calmindst.lnk,
 #                           the queue files' other spellings (Windows names ignore case), and
-#                           the Desktop folder where the file dialog opens.
+#                           the Desktop folder where the file dialog opens, and the process
+#                           table: calmind.exe runs on the Mono runtime under the name calmind,
+#                           so Process.GetProcessesByName("calmind") counts its copies.
 #   host.sh littledoc DIR   the other spellings of identity, COMMANDFILE and PERM.BAL, drive C:
 #                           for the trial files, the names Image.FromFile opens for the logo
 #                           frames, and the browser (IExplore.exe).
-# Run the programs with MONO_IOMAP=all and ALSA_CONFIG_PATH=stubs/asound.conf (the sound card).
+# Run the programs with MONO_IOMAP=all, MONO_PATH=DIR (so a copy started as CurDir() & "\calmind.exe"
+# finds the program's DLLs) and ALSA_CONFIG_PATH=stubs/asound.conf (the sound card).
 set -e
 stubs=$(cd "$(dirname "$0")" && pwd)
 dir=$(cd "$2" && pwd)
@@ -18,10 +21,12 @@ calmind)
     mkdir -p Startup "$HOME/Desktop"
     csharp -e "Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\Microsoft\\Windows\\CurrentVersion\\Explorer\\Shell Folders\").SetValue(\"Startup\", @\"$dir/Startup\");"
     for f in calmind.lnk calmindst.lnk; do
-        sed "s|PROGRAM_FOLDER|$dir|" "$stubs/$f" > "$f" && chmod +x "$f"
+        sed "s|PROGRAM_FOLDER|$dir|g" "$stubs/$f" > "$f" && chmod +x "$f"
     done
     for f in "Audio que.txt" "audio Que.txt" "Audio Que.txt"; do ln -sfn "audio que.txt" "$f"; done
     ln -sfn audio.txt Audio.txt
+    runtime=$(readlink -f "$(command -v mono)")
+    ln -f "$runtime" calmind 2>/dev/null || cp "$runtime" calmind
     ;;
 littledoc)
     ln -sfn identity Identity

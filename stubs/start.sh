@@ -6,7 +6,7 @@
 set -e
 root=$(cd "$(dirname "$0")/.." && pwd)
 case $1 in
-calmind|calmindst) dir=$root/run/calmind; host=calmind; exe=calmind.exe
+calmind|calmindst) dir=$root/run/calmind; host=calmind
     build=$root/002_calmind/src/bin/Debug/net48 ;;
 littledoc) dir=$root/run/LittleDoc; host=littledoc; exe=LittleDoc10.exe
     build=$root/003_LittleDoc10/src/bin/Debug/net48 ;;
@@ -17,7 +17,10 @@ cp -rn "$build"/. "$dir"/
 cp "$build"/*.exe "$build"/*.dll "$dir"/
 [ $host = calmind ] && cp "$root"/001_calmindst/src/bin/Debug/net48/calmindst.exe "$dir"/
 bash "$root/stubs/host.sh" $host "$dir"
-export MONO_IOMAP=all ALSA_CONFIG_PATH=$root/stubs/asound.conf
+export MONO_IOMAP=all MONO_PATH=$dir ALSA_CONFIG_PATH=$root/stubs/asound.conf
 cd "$dir"
-[ "$1" = calmindst ] && exe=calmindst.exe
-exec mono $exe
+case $1 in
+calmind) exec ./calmind calmind.exe ;;
+calmindst) exec mono calmindst.exe ;;
+*) exec mono $exe ;;
+esac

@@ -33,11 +33,15 @@ Public Class ReminderTests
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f As Form In New ArrayList(Application.OpenForms)
-            f.Dispose()
+        CloseForms()
+        For Each p As Process In Process.GetProcessesByName("calmind")
+            p.Kill()
         Next
-        Shell("pkill", "-f", dir)
     End Sub
+
+    Private Shared Function Calmind() As Process
+        Return Start(Path.Combine(CurDir(), "calmind"), {"calmind.exe"})
+    End Function
 
     <Fact>
     Sub C1_FirstStartMovesDueQueueCopiesShortcutAndShowsDueReminders()
@@ -66,6 +70,7 @@ Public Class ReminderTests
         Assert.Equal("", Read("audio que.txt"))
         Assert.True(File.Exists(Path.Combine(dir, "Startup", "calmindst.lnk")))
         Assert.Equal("1", Read("fs").Trim())
+        main.Dispose()
     End Sub
 
     <Fact>
@@ -159,5 +164,82 @@ Public Class ReminderTests
         Assert.Equal(2, Read("audio que.txt").Trim().Split(ControlChars.Lf).Length)
         Assert.Equal("", Read("audio.txt") & Read("audtmp"))
         Assert.False(d.Visible)
+    End Sub
+    <Fact>
+    Sub C6_CancelInTheOnlyCopyAsksWhetherToKeepLooking()
+        Put("fs", 1)
+        Dim child As Process = Calmind()
+        Assert.True(WaitFor(Function() HasWindow("Cancel"), 30))
+        File.Delete("pollstop")
+        Assert.True(ClickWindow("Cancel") And ClickWindow("Yes"))
+        Threading.Thread.Sleep(2000)
+        Assert.False(child.HasExited Or HasWindow("Reminder Message"))
+        child.Kill()
+        child = Calmind()
+        Assert.True(WaitFor(Function() HasWindow("Cancel"), 30))
+        File.Delete("pollstop")
+        Assert.True(ClickWindow("Cancel") And ClickWindow("No") And ClickWindow("OK"))
+        Assert.True(child.WaitForExit(20000))
+    End Sub
+
+    <Fact>
+    Sub C7_TickMovesTodaysQueueShowsDueMessagesAndPlaysDueAudio()
+        Put("fs", 2)
+        Dim child As Process = Calmind()
+        Assert.True(WaitFor(Function() File.Exists("apstrt"), 30))
+        Rec("que.txt", "Pay rent", Today)
+        Rec("que.txt", "Later", Today.AddDays(1))
+        Rec("messagelog.txt", "Water plants", Now.AddSeconds(15))
+        Rec("audio que.txt", wav, Now.AddSeconds(15))
+        Assert.True(WaitFor(Function() HasWindow("Reminder Message"), 90))
+        Assert.Equal("3", Read("fs").Trim())
+        Assert.StartsWith("""Later""", Read("que.txt"))
+        Assert.Equal("", Read("messagelog.txt") & Read("audio que.txt"))
+        Assert.Contains(wav, Read("audtmp"))
+        Assert.True(New FileInfo("sound-card.raw").Length > 0)
+    End Sub
+
+    <Fact>
+    Sub C7_ApplyAsksToRetainPlayedAudio()
+        Dim d As Form2 = Entry()
+        Put("audtmp", """" & wav & """")
+        d.RichTextBox1.Text = "Again tomorrow"
+        d.DateTimePicker1.Value = Now.AddDays(1)
+        Run(Sub() d.Button1.PerformClick(), Click("Yes"))
+        Assert.Equal("Do you want me to retain audio messages?", Messages(0))
+        Assert.StartsWith("""" & wav & """", Read("audio que.txt"))
+        Assert.Equal("", Read("audtmp"))
+    End Sub
+
+    <Fact>
+    Sub C8_SecondCopyOnlyShowsTheEntryDialogThenEnds()
+        Put("fs", 2)
+        Dim first As Process = Calmind()
+        Assert.True(WaitFor(Function() File.Exists("apstrt"), 30))
+        Threading.Thread.Sleep(2000)
+        Assert.False(HasWindow("Reminder Message"))
+        Dim second As Process = Calmind()
+        Assert.True(WaitFor(Function() HasWindow("Reminder Message"), 30))
+        Assert.Equal("1", Read("fs").Trim())
+        Assert.True(ClickWindow("Cancel"))
+        Assert.True(second.WaitForExit(20000))
+        Assert.False(first.HasExited)
+    End Sub
+
+    <Fact>
+    Sub C9_TickRestartsAfterTwoHoursAndTheNewCopyRenewsTheStart()
+        Put("fs", 2)
+        Dim first As Process = Calmind()
+        Assert.True(WaitFor(Function() File.Exists("apstrt"), 30))
+        Threading.Thread.Sleep(2000)
+        Put("apstrt", Now.AddHours(-3))
+        Assert.True(first.WaitForExit(90000))
+        Assert.True(WaitFor(Function() Read("fs").Trim() = "1", 30))
+        Dim renewed As DateTime
+        FileOpen(30, CurDir() & "\apstrt", OpenMode.Input)
+        Input(30, renewed)
+        FileClose(30)
+        Assert.True(renewed > Now.AddMinutes(-2))
+        Assert.Equal(0, Shell("pgrep", "-f", "calmind.exe"))
     End Sub
 End Class

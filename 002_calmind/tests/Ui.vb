@@ -35,14 +35,17 @@ Public Module Ui
 
     ''' <summary>Runs a command to its end and returns its exit code.</summary>
     Public Function Shell(ByVal file As String, ByVal ParamArray args() As String) As Integer
-        Dim p As Process = Start(file, args)
+        Dim p As Process = Start(file, args, True)
+        p.StandardOutput.ReadToEnd()
         p.WaitForExit()
         Return p.ExitCode
     End Function
 
-    Public Function Start(ByVal file As String, ByVal ParamArray args() As String) As Process
+    Public Function Start(ByVal file As String, ByVal args() As String, Optional ByVal quiet As Boolean = False) As Process
         Dim info As New ProcessStartInfo(file, String.Join(" ", Array.ConvertAll(args, Function(a) """" & a & """")))
         info.UseShellExecute = False
+        info.RedirectStandardOutput = quiet
+        info.EnvironmentVariables("MONO_PATH") = CurDir()
         info.WorkingDirectory = CurDir()
         Return Process.Start(info)
     End Function
@@ -113,6 +116,26 @@ Public Module Ui
         Next
         Return Nothing
     End Function
+
+    ''' <summary>
+    ''' Waits for a window of a running program and clicks it: under Mono each control of a child
+    ''' process is an X window named by its text.
+    ''' </summary>
+    Public Function ClickWindow(ByVal name As String) As Boolean
+        Return WaitFor(Function() Shell("bash", "-c", "w=$(xdotool search --onlyvisible --name '^" & name & "$' | head -1); [ ${#w} -gt 0 ] && xdotool mousemove --window $w 5 5 click 1") = 0, 30)
+    End Function
+
+    Public Function HasWindow(ByVal name As String) As Boolean
+        Return Shell("xdotool", "search", "--onlyvisible", "--name", "^" & name & "$") = 0
+    End Function
+
+    ''' <summary>Closes every form a test left open, so that no window of the test runner stays.</summary>
+    Public Sub CloseForms()
+        For Each f As Form In New ArrayList(Application.OpenForms)
+            f.Dispose()
+        Next
+        Application.DoEvents()
+    End Sub
 
     ''' <summary>Waits up to the given seconds for a condition.</summary>
     Public Function WaitFor(ByVal condition As Func(Of Boolean), ByVal seconds As Integer) As Boolean
