@@ -12,4 +12,7 @@ runner=$(dotnet nuget locals global-packages --list | sed 's/^[^:]*: *//')/xunit
 export MONO_IOMAP=all ALSA_CONFIG_PATH=$PWD/stubs/asound.conf
 tests=$(ls 0*/tests/bin/Debug/net48/*.Tests.dll)
 [ $# -gt 0 ] && tests="$*"
-xvfb-run -a -s "-screen 0 1024x768x24" bash -c "for t in $tests; do mono --debug '$runner' \$t -noappdomain -parallel none || fail=1; done; exit \${fail:-0}" | tee /tmp/test-output.txt
+xvfb-run -a -s "-screen 0 1024x768x24" bash -c "for t in $tests; do mono --debug '$runner' \$t -noappdomain -parallel none || fail=1; done; exit \${fail:-0}" 2>&1 | tee /tmp/test-output.txt || status=$?
+awk '/Total: /{gsub(",", ""); for (i = 1; i < NF; i++) { if ($i == "Total:") t += $(i+1); if ($i == "Failed:" || $i == "Errors:") f += $(i+1) }}
+     END {print "tests: " t - f " passed, " f " failed"}' /tmp/test-output.txt
+exit ${status:-0}
