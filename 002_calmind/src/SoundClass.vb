@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class SoundClass
     Public Sub PlaySoundFile(ByVal filename As String)
-        Dim player As New System.Media.SoundPlayer(filename)
+        Dim player As New System.Media.SoundPlayer(IO.Path.GetFullPath(filename))
         player.PlaySync()
     End Sub
 End Class

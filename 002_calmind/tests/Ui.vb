@@ -122,7 +122,7 @@ Public Module Ui
     ''' process is an X window named by its text.
     ''' </summary>
     Public Function ClickWindow(ByVal name As String) As Boolean
-        Return WaitFor(Function() Shell("bash", "-c", "w=$(xdotool search --onlyvisible --name '^" & name & "$' | head -1); [ ${#w} -gt 0 ] && xdotool mousemove --window $w 5 5 click 1") = 0, 30)
+        Return WaitFor(Function() Shell("bash", "-c", "n=0; for w in $(xdotool search --onlyvisible --name '^" & name & "$'); do xdotool mousemove --window $w 5 5 click 1; n=1; done; [ $n = 1 ]") = 0, 30)
     End Function
 
     Public Function HasWindow(ByVal name As String) As Boolean

@@ -355,6 +355,44 @@ Partial Public Class Form2
         End Select
     End Sub
     ''' <summary>
+    ''' The Response List acts for two functions only: under "Choose Category" the clicked category
+    ''' becomes current, and under "Category File To Delete" the clicked file is deleted, after a
+    ''' Yes, and dropped from the category's ansfiles.
+    ''' </summary>
+    Private Sub ListBox2_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox2.SelectedIndexChanged
+        Dim catname As String
+        Dim quest As String
+        Dim chosen As String = ListBox2.SelectedItem
+        If chosen = "" Then Exit Sub
+        If Label2.Text = "Choose Category" Then
+            FileOpen(1, CurDir() & "\identity\curcat.bal", OpenMode.Output)
+            PrintLine(1, Replace(chosen, Chr(34), "#'#"))
+            FileClose(1)
+        ElseIf Label2.Text = "Category File To Delete" Then
+            If MsgBox("Delete " & chosen & " from this category?", MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2 + MsgBoxStyle.Critical, "Delete Category File") = MsgBoxResult.Yes Then
+                FileOpen(1, CurDir() & "\identity\curcat.bal", OpenMode.Input)
+                Input(1, catname)
+                catname = Replace(catname, "#'#", Chr(34))
+                FileClose(1)
+                System.IO.File.Delete(CurDir() & "\Identity\" & catname & "\" & chosen)
+                FileOpen(1, CurDir() & "\Identity\" & catname & "\ansfiles", OpenMode.Input)
+                FileOpen(2, CurDir() & "\Identity\tempans", OpenMode.Output)
+                While Not (EOF(1))
+                    Input(1, quest)
+                    quest = Replace(quest, "#'#", Chr(34))
+                    If quest <> chosen Then
+                        PrintLine(2, Chr(34) & Replace(quest, Chr(34), "#'#") & Chr(34))
+                    End If
+                End While
+                FileClose(1)
+                FileClose(2)
+                System.IO.File.Copy(CurDir() & "\Identity\tempans", CurDir() & "\Identity\" & catname & "\ansfiles", True)
+                System.IO.File.Delete(CurDir() & "\Identity\tempans")
+                ListBox2.Items.Remove(chosen)
+            End If
+        End If
+    End Sub
+    ''' <summary>
     ''' Lists catfile.bal entries followed by comcat.bal entries. Unlike Switch Category, it does
     ''' not drop duplicates or the current category. An empty file adds nothing.
     ''' </summary>
