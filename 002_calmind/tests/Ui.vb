@@ -12,6 +12,7 @@ Public Module Ui
     Public ReadOnly Root As String = FindRoot(Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location))
     ''' <summary>The texts of the message boxes answered during the last Run.</summary>
     Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly Answered As New HashSet(Of Form)
 
     Private Function FindRoot(ByVal dir As String) As String
         Do Until Directory.Exists(Path.Combine(dir, "stubs"))
@@ -57,23 +58,26 @@ Public Module Ui
     Public Sub Run(ByVal act As Action, ByVal ParamArray answers() As Action(Of Form))
         Messages.Clear()
         Dim queue As New Queue(Of Action(Of Form))(answers)
-        Dim seen As New HashSet(Of Form)
+        Dim seen As HashSet(Of Form) = Answered
         Dim failure As Exception = Nothing
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
                                    For Each f As Form In New ArrayList(Application.OpenForms)
                                        If f.Modal AndAlso f.Visible AndAlso seen.Add(f) Then
-                                           Try
-                                               If queue.Count = 0 Then
-                                                   Messages.Add("unexpected: " & MessageText(f))
-                                                   f.Close()
-                                               Else
-                                                   queue.Dequeue()(f)
-                                               End If
-                                           Catch ex As Exception
-                                               If failure Is Nothing Then failure = ex
-                                               f.Close()
-                                           End Try
+                                           Dim answer As Action(Of Form) = If(queue.Count = 0, Nothing, queue.Dequeue())
+                                           f.BeginInvoke(New MethodInvoker(Sub()
+                                                                               Try
+                                                                                   If answer Is Nothing Then
+                                                                                       Messages.Add("unexpected: " & MessageText(f))
+                                                                                       f.Close()
+                                                                                   Else
+                                                                                       answer(f)
+                                                                                   End If
+                                                                               Catch ex As Exception
+                                                                                   If failure Is Nothing Then failure = ex
+                                                                                   f.Close()
+                                                                               End Try
+                                                                           End Sub))
                                        End If
                                    Next
                                End Sub
@@ -134,6 +138,11 @@ Public Module Ui
         For Each f As Form In New ArrayList(Application.OpenForms)
             f.Dispose()
         Next
+        ' A dialog shown with ShowDialog stays undisposed, and Mono's finalizer for it fails.
+        For Each f As Form In Answered
+            f.Dispose()
+        Next
+        Answered.Clear()
         Application.DoEvents()
     End Sub
 

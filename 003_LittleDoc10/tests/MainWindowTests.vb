@@ -1,35 +1,9 @@
 ''' <summary>
-''' LittleDoc's main window (Form1, with Form3 where it opens), in a program folder of its own made
-''' from the build output and the shipped identity folder. Paths that reach End run the program
-''' as a child process.
+''' LittleDoc's main window (Form1, with Form3 where it opens). Paths that reach End run the
+''' program as a child process.
 ''' </summary>
 Public Class MainWindowTests
-    Implements IDisposable
-
-    Protected ReadOnly dir As String = NewFolder("003_LittleDoc10", "littledoc")
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        CloseForms()
-        Shell("pkill", "-f", "LittleDoc10.exe")
-    End Sub
-
-    Protected Shared Sub Put(ByVal file As String, ByVal ParamArray lines() As String)
-        IO.File.WriteAllLines(CurDir() & "/identity/" & file, lines)
-    End Sub
-
-    Protected Shared Function Started() As Form1
-        Dim f As New Form1
-        f.Show()
-        Return f
-    End Function
-
-    Protected Shared Sub Choose(ByVal f As Form1, ByVal item As String, ByVal ParamArray answers() As Action(Of Form))
-        Run(Sub() f.ListBox1.SelectedItem = item, answers)
-    End Sub
-
-    Protected Shared Function Items(ByVal list As ListBox) As String()
-        Return list.Items.Cast(Of Object)().Select(Function(o) CStr(o)).ToArray()
-    End Function
+    Inherits LittleDocTest
 
     Private Shared Sub ClickOn(ByVal c As Control)
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
@@ -58,7 +32,9 @@ Public Class MainWindowTests
         Assert.True(ClickWindow("OK"))
         Assert.True(WaitFor(Function() HasWindow("Product Activation"), 30))
         Assert.Equal("Close", Read("C:/Program Files/WS/LDtck2").Trim())
-        Assert.True(ClickWindow("OK") And ClickWindow("OK"))
+        Assert.True(ClickWindow("OK"))
+        Assert.True(WaitFor(Function() HasWindow("LittleDoc10"), 30))
+        Assert.True(ClickWindow("OK"))
         Assert.True(child.WaitForExit(20000))
         Assert.Equal("""0""", Read("identity/commandfile/seek").Trim())
     End Sub
@@ -157,6 +133,7 @@ Public Class MainWindowTests
         Dim child As Process = Start("mono", {"LittleDoc10.exe"})
         Assert.True(ClickWindow("Exit"))
         Assert.True(child.WaitForExit(20000))
+        Assert.Equal(0, child.ExitCode)
     End Sub
 
     <Fact>
