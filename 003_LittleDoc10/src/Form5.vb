@@ -86,14 +86,15 @@ Public Class Form5
                 ' so the work grows as entries times pairs.
                 For j = 1 To ListBox2.Items.Count
                     FileOpen(2, CurDir() + "\identity\" + curcat + "\" + ansFile, OpenMode.Input)
-                    Do While Not EOF(2) Or Not x = 1
+                    Do While Not EOF(2)
                         Dim qu As String
                         Dim an As String
                         Input(2, qu)
                         Input(2, an)
                         qu = Replace(qu, "#'#", """")
                         an = Replace(an, "#'#", """")
-                        If ListBox2.Items(j - 1) = qu Then
+                        ' A repeated question's pairs are all written at its first place in the new order.
+                        If ListBox2.Items(j - 1) = qu And ListBox2.Items.IndexOf(qu) = j - 1 Then
                             FileOpen(3, CurDir() + "\identity\tempsort", OpenMode.Append)
                             qu = Replace(qu, """", "#'#")
                             an = Replace(an, """", "#'#")
@@ -114,6 +115,8 @@ Public Class Form5
                 ansfilepath2 = CurDir() + "\identity\" + curcat + "\" + ansFile
                 ' The answer file is overwritten with the reordered copy.
                 System.IO.File.Copy(ansfilepath1, ansfilepath2, True)
+                FileOpen(3, CurDir() + "\identity\tempsort", OpenMode.Output)
+                FileClose(3)
             Loop
             FileClose(1)
             MsgBox("Save Completed")

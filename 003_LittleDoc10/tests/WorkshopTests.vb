@@ -49,6 +49,26 @@ Public Class WorkshopTests
     End Sub
 
     <Fact>
+    Sub W1_SortItemsKeepsEachAnswerFilesOwnPairsWithRepeatedQuestions()
+        Current("Recipes")
+        IO.File.AppendAllText("identity/Recipes/PERM.BAL", """Make tea""" & vbCrLf & """Or use a bag.""" & vbCrLf)
+        IO.File.WriteAllText("identity/Recipes/PERM2.BAL", """Fry an egg""" & vbCrLf & """Use butter.""" & vbCrLf)
+        IO.File.AppendAllText("identity/Recipes/ansfiles", """PERM2.BAL""" & vbCrLf)
+        Apply("Sort Operations", Nothing, Nothing)
+        Dim sort As Form5 = Application.OpenForms.OfType(Of Form5)().Single()
+        sort.RadioButton2.Checked = True
+        Assert.Equal({"Boil an egg", "Make tea", "Make tea", "Fry an egg"}, Items(sort.ListBox1))
+        For Each q As String In {"Fry an egg", "Make tea", "Make tea", "Boil an egg"}
+            sort.ListBox1.SelectedItem = q
+            sort.Button1.PerformClick()
+        Next
+        Run(Sub() sort.MenuItem2.PerformClick(), Click("OK"))
+        Assert.Equal({"""Make tea""", """Pour hot water over the #'#green#'# tea.""", """Make tea""", """Or use a bag.""", """Boil an egg""", """Boil it for eight minutes."""},
+                     IO.File.ReadAllLines("identity/Recipes/PERM.BAL"))
+        Assert.Equal({"""Fry an egg""", """Use butter."""}, IO.File.ReadAllLines("identity/Recipes/PERM2.BAL"))
+    End Sub
+
+    <Fact>
     Sub W2_LogoAnimationTesterPlaysTheAnimation()
         Put("seq", "3,""prop"",4,1")
         Put("curcount", "1")
