@@ -10,7 +10,7 @@ for p in 001_calmindst/src/calmindst.csproj 002_calmind/src/calmind.vbproj 003_L
 done
 runner=$(dotnet nuget locals global-packages --list | sed 's/^[^:]*: *//')/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
 export MONO_IOMAP=all ALSA_CONFIG_PATH=$PWD/stubs/asound.conf
-tests=$(ls 0*/tests/bin/Debug/net48/*.Tests.dll)
+tests=$(echo 0*/tests/bin/Debug/net48/*.Tests.dll)
 [ $# -gt 0 ] && tests="$*"
 xvfb-run -a -s "-screen 0 1024x768x24" bash -c "for t in $tests; do mono --debug '$runner' \$t -noappdomain -parallel none || fail=1; done; exit \${fail:-0}" 2>&1 | tee /tmp/test-output.txt || status=$?
 awk '/Total: /{gsub(",", ""); for (i = 1; i < NF; i++) { if ($i == "Total:") t += $(i+1); if ($i == "Failed:" || $i == "Errors:") f += $(i+1) }}
