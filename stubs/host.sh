@@ -3,8 +3,8 @@
 # paths and pieces work under Mono here.
 #   host.sh calmind DIR     the Startup folder DIR/Startup named by the registry value
 #                           Shell Folders\Startup, the shortcuts calmind.lnk and calmindst.lnk,
-#                           the queue files' other spellings (Windows names ignore case), and
-#                           the Desktop folder where the file dialog opens, and the process
+#                           the queue files' other spellings (Windows names ignore case), the
+#                           Desktop folder where the file dialog opens, and the process
 #                           table: calmind.exe runs on the Mono runtime under the name calmind,
 #                           so Process.GetProcessesByName("calmind") counts its copies.
 #   host.sh littledoc DIR   the other spellings of identity, COMMANDFILE and PERM.BAL, drive C:
