@@ -8,7 +8,7 @@ root=$(cd "$(dirname "$0")/.." && pwd)
 case $1 in
 calmind|calmindst) dir=$root/run/calmind; host=calmind
     build=$root/002_calmind/src/bin/Debug/net48 ;;
-littledoc) dir=$root/run/LittleDoc; host=littledoc; exe=LittleDoc10.exe
+littledoc) dir=$root/run/LittleDoc; host=littledoc
     build=$root/003_LittleDoc10/src/bin/Debug/net48 ;;
 *) echo "usage: start.sh calmind|calmindst|littledoc" >&2; exit 2 ;;
 esac
@@ -22,5 +22,5 @@ cd "$dir"
 case $1 in
 calmind) exec ./calmind calmind.exe ;;
 calmindst) exec mono calmindst.exe ;;
-*) exec mono $exe ;;
+littledoc) exec mono LittleDoc10.exe ;;
 esac

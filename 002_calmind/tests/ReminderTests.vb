@@ -43,6 +43,18 @@ Public Class ReminderTests
         Return Start(Path.Combine(CurDir(), "calmind"), {"calmind.exe"})
     End Function
 
+    ''' <summary>
+    ''' calmind started with fs 2, as calmindst starts it, once its start has run: the Startup
+    ''' shortcut is copied after the queues are rewritten, and checkexpire follows at once.
+    ''' </summary>
+    Private Function StartedByCalmindst() As Process
+        Put("fs", 2)
+        Dim child As Process = Calmind()
+        Assert.True(WaitFor(Function() File.Exists(Path.Combine(dir, "Startup", "calmindst.lnk")), 30))
+        Threading.Thread.Sleep(2000)
+        Return child
+    End Function
+
     <Fact>
     Sub C1_FirstStartMovesDueQueueCopiesShortcutAndShowsDueReminders()
         Rec("que.txt", "Call #'#Bob#'#", Today)
@@ -172,8 +184,8 @@ Public Class ReminderTests
         Assert.True(WaitFor(Function() HasWindow("Cancel"), 30))
         File.Delete("pollstop")
         Assert.True(ClickWindow("Cancel") And ClickWindow("Yes"))
-        Threading.Thread.Sleep(2000)
-        Assert.False(child.HasExited Or HasWindow("Reminder Message"))
+        Assert.True(WaitFor(Function() Not HasWindow("Reminder Message"), 20))
+        Assert.False(child.HasExited)
         child.Kill()
         child = Calmind()
         Assert.True(WaitFor(Function() HasWindow("Cancel"), 30))
@@ -184,9 +196,7 @@ Public Class ReminderTests
 
     <Fact>
     Sub C7_TickMovesTodaysQueueShowsDueMessagesAndPlaysDueAudio()
-        Put("fs", 2)
-        Dim child As Process = Calmind()
-        Assert.True(WaitFor(Function() File.Exists("apstrt"), 30))
+        Dim child As Process = StartedByCalmindst()
         Rec("que.txt", "Pay rent", Today)
         Rec("que.txt", "Later", Today.AddDays(1))
         Rec("messagelog.txt", "Water plants", Now.AddSeconds(15))
@@ -213,10 +223,7 @@ Public Class ReminderTests
 
     <Fact>
     Sub C8_SecondCopyOnlyShowsTheEntryDialogThenEnds()
-        Put("fs", 2)
-        Dim first As Process = Calmind()
-        Assert.True(WaitFor(Function() File.Exists("apstrt"), 30))
-        Threading.Thread.Sleep(2000)
+        Dim first As Process = StartedByCalmindst()
         Assert.False(HasWindow("Reminder Message"))
         Dim second As Process = Calmind()
         Assert.True(WaitFor(Function() HasWindow("Reminder Message"), 30))
@@ -228,10 +235,7 @@ Public Class ReminderTests
 
     <Fact>
     Sub C9_TickRestartsAfterTwoHoursAndTheNewCopyRenewsTheStart()
-        Put("fs", 2)
-        Dim first As Process = Calmind()
-        Assert.True(WaitFor(Function() File.Exists("apstrt"), 30))
-        Threading.Thread.Sleep(2000)
+        Dim first As Process = StartedByCalmindst()
         Put("apstrt", Now.AddHours(-3))
         Assert.True(first.WaitForExit(90000))
         Assert.True(WaitFor(Function() Read("fs").Trim() = "1", 30))
