@@ -29,6 +29,8 @@ public class LauncherTests : IDisposable
     public void Dispose()
     {
         foreach (var p in Process.GetProcessesByName("calmind")) p.Kill();
+        // A killed copy is counted by name until it is reaped; the next test must not meet it.
+        for (int i = 0; i < 120 && Process.GetProcessesByName("calmind").Length > 0; i++) Thread.Sleep(250);
     }
 
     [Fact]

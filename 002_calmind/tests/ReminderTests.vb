@@ -37,6 +37,8 @@ Public Class ReminderTests
         For Each p As Process In Process.GetProcessesByName("calmind")
             p.Kill()
         Next
+        ' A killed copy is counted by name until it is reaped; the next test must not meet it.
+        WaitFor(Function() Process.GetProcessesByName("calmind").Length = 0, 30)
     End Sub
 
     Private Shared Function Calmind() As Process
