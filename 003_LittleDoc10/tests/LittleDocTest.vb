@@ -26,6 +26,11 @@ Public MustInherit Class LittleDocTest
         Run(Sub() f.ListBox1.SelectedItem = item, answers)
     End Sub
 
+    ''' <summary>Clicks a control that has no PerformClick (a picture box, the form itself).</summary>
+    Protected Shared Sub ClickOn(ByVal c As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
     Protected Shared Function Items(ByVal list As ListBox) As String()
         Return list.Items.Cast(Of Object)().Select(Function(o) CStr(o)).ToArray()
     End Function

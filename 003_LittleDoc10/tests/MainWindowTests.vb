@@ -5,10 +5,6 @@
 Public Class MainWindowTests
     Inherits LittleDocTest
 
-    Private Shared Sub ClickOn(ByVal c As Control)
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
-    End Sub
-
     <Fact>
     Sub L1_StartShowsTitleLogoIndexAndRecordsTheTrial()
         Dim f As Form1 = Started()

@@ -74,7 +74,7 @@ Public Class WorkshopTests
         Put("curcount", "1")
         Apply("Logo Animation Tester", Nothing, Nothing)
         Dim tester As Form4 = Application.OpenForms.OfType(Of Form4)().Single()
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tester.PictureBox1, {EventArgs.Empty})
+        ClickOn(tester.PictureBox1)
         Assert.Equal("2", Read("identity/curcount").Trim())
         Assert.NotNull(tester.PictureBox1.Image)
     End Sub
