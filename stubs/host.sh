@@ -10,8 +10,7 @@
 #   host.sh littledoc DIR   the other spellings of identity, COMMANDFILE and PERM.BAL, drive C:
 #                           for the trial files, the names Image.FromFile opens for the logo
 #                           frames, and the browser (IExplore.exe).
-# Run the programs with MONO_IOMAP=all, MONO_PATH=DIR (so a copy started as CurDir() & "\calmind.exe"
-# finds the program's DLLs) and ALSA_CONFIG_PATH=stubs/asound.conf (the sound card).
+# Run the programs with MONO_IOMAP=all and ALSA_CONFIG_PATH=stubs/asound.conf (the sound card).
 set -e
 stubs=$(cd "$(dirname "$0")" && pwd)
 dir=$(cd "$2" && pwd)

@@ -14,10 +14,10 @@ littledoc) dir=$root/run/LittleDoc; host=littledoc
 esac
 mkdir -p "$dir"
 cp -rn "$build"/. "$dir"/
-cp "$build"/*.exe "$build"/*.dll "$dir"/
+cp "$build"/*.exe "$build"/*.exe.config "$build"/*.dll "$dir"/
 [ $host = calmind ] && cp "$root"/001_calmindst/src/bin/Debug/net48/calmindst.exe "$dir"/
 bash "$root/stubs/host.sh" $host "$dir"
-export MONO_IOMAP=all MONO_PATH=$dir ALSA_CONFIG_PATH=$root/stubs/asound.conf
+export MONO_IOMAP=all ALSA_CONFIG_PATH=$root/stubs/asound.conf
 cd "$dir"
 case $1 in
 calmind) exec ./calmind calmind.exe ;;

@@ -21,9 +21,7 @@ public class LauncherTests : IDisposable
 
     static Process Run(string file, string args, string dir)
     {
-        var info = new ProcessStartInfo(file, args) { UseShellExecute = false, WorkingDirectory = dir };
-        info.EnvironmentVariables["MONO_PATH"] = dir;
-        return Process.Start(info);
+        return Process.Start(new ProcessStartInfo(file, args) { UseShellExecute = false, WorkingDirectory = dir });
     }
 
     public void Dispose()

@@ -235,7 +235,7 @@ Public Class Form1
         ' Once apstrt is more than two hours old, a new copy is launched and this one ends. fs =
         ' 43 tells the new copy, in Form1_Load, that this is a restart.
         If startup < (Now.Subtract(System.TimeSpan.FromHours(2))) Then
-            System.Diagnostics.Process.Start(CurDir() & "\calmind.exe")
+            System.Diagnostics.Process.Start(IO.Path.Combine(CurDir(), "calmind.exe"))
             FileOpen(1, CurDir() & "\fs", OpenMode.Output, OpenAccess.Default, OpenShare.Default)
             PrintLine(1, 43)
             FileClose(1)

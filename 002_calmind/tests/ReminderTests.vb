@@ -194,6 +194,7 @@ Public Class ReminderTests
         File.Delete("pollstop")
         Assert.True(ClickWindow("Cancel") And ClickWindow("No") And ClickWindow("OK"))
         Assert.True(child.WaitForExit(20000))
+        Assert.Equal(0, child.ExitCode)
     End Sub
 
     <Fact>
@@ -232,6 +233,7 @@ Public Class ReminderTests
         Assert.Equal("1", Read("fs").Trim())
         Assert.True(ClickWindow("Cancel"))
         Assert.True(second.WaitForExit(20000))
+        Assert.Equal(0, second.ExitCode)
         Assert.False(first.HasExited)
     End Sub
 
@@ -240,6 +242,7 @@ Public Class ReminderTests
         Dim first As Process = StartedByCalmindst()
         Put("apstrt", Now.AddHours(-3))
         Assert.True(first.WaitForExit(90000))
+        Assert.Equal(0, first.ExitCode)
         Assert.True(WaitFor(Function() Read("fs").Trim() = "1", 30))
         Dim renewed As DateTime
         FileOpen(30, CurDir() & "\apstrt", OpenMode.Input)
@@ -247,5 +250,7 @@ Public Class ReminderTests
         FileClose(30)
         Assert.True(renewed > Now.AddMinutes(-2))
         Assert.Equal(0, Shell("pgrep", "-f", "calmind.exe"))
+        ' The new copy's own tick counts it as the only copy and does its work.
+        Assert.True(WaitFor(Function() Read("fs").Trim() = "3", 90))
     End Sub
 End Class

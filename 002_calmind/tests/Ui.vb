@@ -46,7 +46,6 @@ Public Module Ui
         Dim info As New ProcessStartInfo(file, String.Join(" ", Array.ConvertAll(args, Function(a) """" & a & """")))
         info.UseShellExecute = False
         info.RedirectStandardOutput = quiet
-        info.EnvironmentVariables("MONO_PATH") = CurDir()
         info.WorkingDirectory = CurDir()
         Return Process.Start(info)
     End Function
