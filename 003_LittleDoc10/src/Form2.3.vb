@@ -1152,7 +1152,7 @@ moveend:
                         ' PERM.BAL.
                         Do While EOF(1) = False
                             Input(1, hold1)
-                            perm = Replace(perm, "#'#", Chr(34))
+                            hold1 = Replace(hold1, "#'#", Chr(34))
                             Input(1, permdat)
                             permdat = Replace(permdat, "#'#", Chr(34))
                             ' A pair matches on either field. If several pairs match, edithold.bal

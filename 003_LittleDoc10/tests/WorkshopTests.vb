@@ -267,15 +267,17 @@ Public Class WorkshopTests
     <Fact>
     Sub W16_EditRecordLoadsThePairThenWritesTheChange()
         Current("Recipes")
+        IO.File.AppendAllText("identity/Recipes/PERM.BAL", """Prune #'#hard#'#""" & vbCrLf & """In late winter, cut back by a third.""" & vbCrLf)
         w.ListBox1.SelectedItem = "Edit Record"
-        w.ListBox2.SelectedItem = "Pour hot water over the ""green"" tea."
+        w.ListBox2.SelectedItem = "Prune ""hard"""
         Run(Sub() w.Button1.PerformClick())
         Assert.Equal("Response To Edit", w.Label4.Text)
-        Assert.Equal("Make tea", w.TextBox1.Text)
-        w.RichTextBox1.Text = "Use ""black"" tea."
+        Assert.Equal("In late winter, cut back by a third.", w.RichTextBox1.Text)
+        w.RichTextBox1.Text = "Use ""sharp"" shears."
         Run(Sub() w.Button1.PerformClick())
         Assert.Equal("New Response", w.Label4.Text)
-        Assert.Equal({"""Boil an egg""", """Boil it for eight minutes.""", """Make tea""", """Use #'#black#'# tea."""}, IO.File.ReadAllLines("identity/Recipes/PERM.BAL"))
+        Assert.Equal({"""Boil an egg""", """Boil it for eight minutes.""", """Make tea""", """Pour hot water over the #'#green#'# tea.""", """Prune #'#hard#'#""", """Use #'#sharp#'# shears."""},
+                     IO.File.ReadAllLines("identity/Recipes/PERM.BAL"))
     End Sub
 
     <Fact>
