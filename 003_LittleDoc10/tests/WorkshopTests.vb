@@ -272,6 +272,7 @@ Public Class WorkshopTests
         w.ListBox2.SelectedItem = "Prune ""hard"""
         Run(Sub() w.Button1.PerformClick())
         Assert.Equal("Response To Edit", w.Label4.Text)
+        Assert.Equal("Prune ""hard""", w.TextBox1.Text)
         Assert.Equal("In late winter, cut back by a third.", w.RichTextBox1.Text)
         w.RichTextBox1.Text = "Use ""sharp"" shears."
         Run(Sub() w.Button1.PerformClick())
