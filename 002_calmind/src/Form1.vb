@@ -235,10 +235,10 @@ Public Class Form1
         ' Once apstrt is more than two hours old, a new copy is launched and this one ends. fs =
         ' 43 tells the new copy, in Form1_Load, that this is a restart.
         If startup < (Now.Subtract(System.TimeSpan.FromHours(2))) Then
-            System.Diagnostics.Process.Start(IO.Path.Combine(CurDir(), "calmind.exe"))
             FileOpen(1, CurDir() & "\fs", OpenMode.Output, OpenAccess.Default, OpenShare.Default)
             PrintLine(1, 43)
             FileClose(1)
+            System.Diagnostics.Process.Start(IO.Path.Combine(CurDir(), "calmind.exe"))
             End
         End If
 
@@ -362,7 +362,6 @@ go1a:
         Catch
             FileClose(8)
             MsgBox("Error checking current messages")
-            GoTo go1a
         End Try
 skip1:
         If System.IO.File.Exists(CurDir() & "\audio que.txt") = True Then
@@ -385,7 +384,10 @@ skip1:
                         ' Embedded quotes are stored as #'# in the queue files, so they are
                         ' restored only for playback, then escaped again before logging.
                         tomsg4 = Replace(tomsg4, "#'#", """")
-                        filereader2.PlaySoundFile(tomsg4)
+                        Try
+                            filereader2.PlaySoundFile(tomsg4)
+                        Catch
+                        End Try
                         vc = 1
                         tomsg4 = Replace(tomsg4, """", "#'#")
                         PrintLine(26, """" & tomsg4 & """")
@@ -405,6 +407,9 @@ skip1:
                 System.IO.File.Delete(CurDir() & "\tmpa")
 
             Catch
+                FileClose(26)
+                FileClose(25)
+                FileClose(27)
             End Try
         End If
         'popup display message
@@ -443,7 +448,8 @@ go1:
                 FileClose(9)
                 System.IO.File.Delete(CurDir() & "\tempm")
                 MsgBox("Error getting qued today")
-                GoTo go1
+                ' The log is then kept as it is: with dyup 0 it is neither truncated nor replaced.
+                dyup = 0
             End Try
             ' dyup holds the result for the last record read. With no tempm, every record matched
             ' a due message, so the log is truncated.

@@ -150,9 +150,8 @@ Public Class Form2
                     FileClose(10)
                 End If
             Catch
-                FileClose(10)
+                FileClose(10, 25, 26)
                 MsgBox("Error in placing message")
-                GoTo 100
             End Try
         End If
         ' And binds tighter than Or, so this whole test is true exactly when tempaudiomessage is
@@ -260,7 +259,7 @@ Public Class Form2
                 FileClose(10)
             End If
         Catch ex As Exception
-
+            FileClose(10)
         End Try
 100:    Try
             FileOpen(10, CurDir() & "\que.txt", OpenMode.Input)
@@ -282,7 +281,7 @@ Public Class Form2
             Loop
             FileClose(10)
         Catch ex As Exception
-            GoTo 100
+            FileClose(10)
         End Try
     End Sub
 
@@ -336,7 +335,6 @@ Public Class Form2
         Catch ex As Exception
             FileClose(10)
             FileClose(11)
-            GoTo 100
         End Try
 101:    Try
             FileOpen(10, CurDir() & "\que.txt", OpenMode.Input)
@@ -372,7 +370,6 @@ Public Class Form2
         Catch ex As Exception
             FileClose(10)
             FileClose(11)
-            GoTo 101
         End Try
 102:    Try
             ' Windows file names ignore case, so "Audio que.txt" is the same file as "audio
@@ -508,7 +505,7 @@ Public Class Form2
             Button4.Visible = True
             Label2.Text = "Message"
         Else
-            If IO.File.Exists(CurDir() & "\audio.txt") = True Then
+            If IO.File.Exists(CurDir() & "\audio.txt") = True And IO.File.Exists(CurDir() & "\audio Que.txt") = True Then
                 FileOpen(2, CurDir() & "\audio.txt", OpenMode.Input)
                 Do While EOF(2) = False
                     Input(2, Tmsg1)
@@ -532,7 +529,7 @@ Public Class Form2
                 Loop
                 FileClose(2)
             End If
-            If IO.File.Exists(CurDir() & "\audtmp") = True Then
+            If IO.File.Exists(CurDir() & "\audtmp") = True And IO.File.Exists(CurDir() & "\Audio Que.txt") = True Then
                 FileOpen(2, CurDir() & "\audtmp", OpenMode.Input)
                 Do While EOF(2) = False
                     Input(2, Tmsg1)

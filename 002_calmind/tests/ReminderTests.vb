@@ -88,6 +88,26 @@ Public Class ReminderTests
     End Sub
 
     <Fact>
+    Sub C1_ABrokenLogRecordIsReportedOnceAndASoundThatCannotPlayIsStillTakenFromTheQueue()
+        Rec("messagelog.txt", "Due now", Now.AddMinutes(-1))
+        File.AppendAllText("messagelog.txt", """No date line""" & vbCrLf)
+        Dim log As String = Read("messagelog.txt")
+        Rec("audio que.txt", "/moved away.wav", Now.AddMinutes(-1))
+        Rec("audio que.txt", wav, Now.AddMinutes(-1))
+        Dim shown As String = ""
+        Dim main As New Form1
+        Run(Sub() main.Show(), Click("OK"), Click("OK"), Sub(f)
+                                                             shown = DirectCast(f, Form2).RichTextBox1.Text
+                                                             f.Close()
+                                                         End Sub)
+        Assert.Equal({"Error checking current messages", "Error getting qued today"}, Messages)
+        Assert.Equal("Due now", shown)
+        Assert.Equal(log, Read("messagelog.txt"))
+        Assert.Equal("", Read("audio que.txt"))
+        main.Dispose()
+    End Sub
+
+    <Fact>
     Sub C2_ApplyRefusesPastTimeAndEmptyText()
         Dim d As Form2 = Entry()
         d.RichTextBox1.Text = "Too late"
@@ -99,6 +119,11 @@ Public Class ReminderTests
         Run(Sub() d.Button1.PerformClick(), Click("OK"))
         Assert.Equal("Enter text of reminder before saving.", Messages(0))
         Assert.Equal("", Read("messagelog.txt") & Read("que.txt"))
+        File.Delete("que.txt")
+        Directory.CreateDirectory("que.txt")
+        d.RichTextBox1.Text = "Dentist"
+        Run(Sub() d.Button1.PerformClick(), Click("OK"))
+        Assert.Equal({"Error in placing message"}, Messages)
     End Sub
 
     <Fact>
@@ -144,6 +169,12 @@ Public Class ReminderTests
         d.Button2.PerformClick()
         Assert.True(d.RichTextBox1.Visible And Not d.ListBox1.Visible)
         Assert.Equal("Message", d.Label2.Text)
+        File.AppendAllText("messagelog.txt", """No date line""" & vbCrLf)
+        Run(Sub() d.Button3.PerformClick())
+        Assert.Equal(New Object() {"Lunch", "Say ""hi""", wav}, d.ListBox1.Items.Cast(Of Object)().ToArray())
+        File.Delete("que.txt")
+        Run(Sub() d.Button3.PerformClick())
+        Assert.Equal(New Object() {"Lunch"}, d.ListBox1.Items.Cast(Of Object)().ToArray())
     End Sub
 
     <Fact>
@@ -163,6 +194,10 @@ Public Class ReminderTests
         Assert.DoesNotContain("Dentist", Read("que.txt"))
         Assert.Contains("Gym", Read("que.txt"))
         Assert.Equal(New Object() {"Gym"}, d.ListBox1.Items.Cast(Of Object)().ToArray())
+        File.Delete("messagelog.txt")
+        d.ListBox1.SelectedItem = "Gym"
+        Run(Sub() doubleClick.Invoke(d.ListBox1, {EventArgs.Empty}), Click("Yes"))
+        Assert.Equal("", Read("que.txt"))
     End Sub
 
     <Fact>
@@ -177,6 +212,15 @@ Public Class ReminderTests
         Assert.Equal("""/keep.wav""", Read("audio que.txt").Split(ControlChars.Lf)(0).Trim())
         Assert.Equal(2, Read("audio que.txt").Trim().Split(ControlChars.Lf).Length)
         Assert.Equal("", Read("audio.txt") & Read("audtmp"))
+        Assert.False(d.Visible)
+        d = Entry()
+        ' The queue is missing under each of its spellings, as a missing file is on Windows.
+        For Each f As String In {"audio que.txt", "Audio que.txt", "audio Que.txt", "Audio Que.txt"}
+            File.Delete(f)
+        Next
+        Put("audio.txt", """" & wav & """")
+        d.Button2.PerformClick()
+        Assert.Equal("", Read("audio.txt"))
         Assert.False(d.Visible)
     End Sub
     <Fact>

@@ -81,10 +81,16 @@ Public Module Ui
                                    Next
                                End Sub
         timer.Start()
+        ' A step that never returns (a retry loop) ends the test run, so it fails instead of hanging.
+        Dim watchdog As New Threading.Timer(Sub(s)
+                                                Console.Error.WriteLine("A step ran over 60 s; the test run is stopped.")
+                                                Environment.Exit(1)
+                                            End Sub, Nothing, 60000, Threading.Timeout.Infinite)
         Try
             act()
         Finally
             timer.Dispose()
+            watchdog.Dispose()
         End Try
         If failure IsNot Nothing Then Throw New Exception("answer failed", failure)
         Assert.Empty(queue)
