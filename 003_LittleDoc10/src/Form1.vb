@@ -27,6 +27,7 @@ Public Class Form1
         FileClose(1)
         Me.Text = x
         'load splash screen
+        x = ""
         FileOpen(1, CurDir() + "\identity\seq", OpenMode.Input)
         Dim visitcount As Long
         Dim animate As Integer
@@ -203,7 +204,7 @@ Public Class Form1
             'first save current categoryt name for use in keyword search
             FileOpen(1, CurDir() + "\identity\curcat.bal", OpenMode.Output)
             temp = Replace(temp, """", "#'#")
-            PrintLine(1, temp)
+            PrintLine(1, """" + temp + """")
             FileClose(1)
             temp = Replace(temp, "#'#", """")
             curcat = temp

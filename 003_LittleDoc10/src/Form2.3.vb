@@ -487,6 +487,7 @@ moveend:
                             FileClose(2)
                             FileClose(3)
                             MsgBox("A problem occurred in trying to complete this operation.  Try again.  If the problem persists, contact JalriRex Support for assistance.")
+                            GoTo 2000
 
                         End Try
                         MsgBox("Move Content completed")
@@ -580,9 +581,8 @@ moveend:
                             System.IO.Directory.Delete(CurDir() & "\Identity\" + TextBox1.Text, True)
                             'the next section of code removes the category from catfile.bal
                             FileOpen(1, CurDir() + "\Identity\catfile.bal", OpenMode.Input)
-                            ' catfile.bal is rebuilt without the deleted name. Its entries are
-                            ' plain lines without surrounding quotes, and they are written back
-                            ' the same way.
+                            ' catfile.bal is rebuilt without the deleted name. Each kept entry is
+                            ' written back as a quoted field, so a comma in a name stays in it.
                             Do While EOF(1) = False
                                 Input(1, qtemp)
                                 qtemp = Replace(qtemp, "#'#", Chr(34))
@@ -592,7 +592,7 @@ moveend:
                                     ' below needs it.
                                     FileOpen(2, CurDir() + "\Identity\temp1", OpenMode.Append)
                                     qtemp = Replace(qtemp, Chr(34), "#'#")
-                                    PrintLine(2, qtemp)
+                                    PrintLine(2, Chr(34) + qtemp + Chr(34))
                                     FileClose(2)
                                 End If
                             Loop
@@ -770,9 +770,9 @@ moveend:
                         ' were created.
                         FileOpen(1, CurDir() + "\Identity\catfile.bal", OpenMode.Append)
                         TextBox1.Text = Replace(TextBox1.Text, Chr(34), "#'#")
-                        ' catfile.bal entries are written without quotes, matching how Delete
-                        ' Category rebuilds the file.
-                        PrintLine(1, TextBox1.Text)
+                        ' catfile.bal entries are written as quoted fields, as Delete Category
+                        ' rebuilds the file, so a comma in a name stays in it.
+                        PrintLine(1, Chr(34) + TextBox1.Text + Chr(34))
                         TextBox1.Text = Replace(TextBox1.Text, "#'#", Chr(34))
                         FileClose(1)
                         showcats()
@@ -931,7 +931,7 @@ moveend:
                         TextBox1.Text = ""
                         RichTextBox1.Text = ""
                         quesans()
-                        If TypeOf CObj(Err.GetException) Is System.IO.FileAccess Then
+                        If TypeOf Err.GetException Is System.IO.IOException Or TypeOf Err.GetException Is UnauthorizedAccessException Then
                             FileClose(1)
                             MsgBox("Caution: Category may be too full to add more information.")
                             TextBox1.Text = ""

@@ -366,7 +366,7 @@ Partial Public Class Form2
         If chosen = "" Then Exit Sub
         If Label2.Text = "Choose Category" Then
             FileOpen(1, CurDir() & "\identity\curcat.bal", OpenMode.Output)
-            PrintLine(1, Replace(chosen, Chr(34), "#'#"))
+            PrintLine(1, Chr(34) & Replace(chosen, Chr(34), "#'#") & Chr(34))
             FileClose(1)
         ElseIf Label2.Text = "Category File To Delete" Then
             If MsgBox("Delete " & chosen & " from this category?", MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2 + MsgBoxStyle.Critical, "Delete Category File") = MsgBoxResult.Yes Then

@@ -88,9 +88,7 @@ Public Class Form3
         If Me.Text = "New Password" Then
             If TextBox1.Text = TextBox2.Text And TextBox1.Text <> "" Then
                 FileOpen(1, CurDir & "\Identity\ltech.bal", OpenMode.Output)
-                TextBox1.Text = Replace(TextBox1.Text, Chr(34), "#'#", 1, , 0)
-                PrintLine(1, TextBox1.Text)
-                TextBox1.Text = Replace(TextBox1.Text, "#'#", Chr(34), 1, , 0)
+                PrintLine(1, Chr(34) & PasswordHash(TextBox1.Text, "") & Chr(34))
                 FileClose(1)
                 Me.Close()
             Else
@@ -104,7 +102,7 @@ Public Class Form3
             Input(1, strPass)
             strPass = Replace(strPass, "#'#", Chr(34), 1, , 0)
             FileClose(1)
-            If UCase(TextBox1.Text) = UCase(strPass) Then
+            If PasswordHash(TextBox1.Text, strPass) = strPass Then
                 Dim frm As New Form2
                 frm.Show()
                 Me.Close()
@@ -137,6 +135,21 @@ Public Class Form3
         End If
 
     End Sub
+
+    ''' <summary>
+    ''' ltech.bal keeps the lab password only as a salted PBKDF2 hash of its upper-case text, so the
+    ''' check stays blind to case. The salt is taken from the stored value, or drawn anew for a new one.
+    ''' </summary>
+    Private Shared Function PasswordHash(ByVal password As String, ByVal stored As String) As String
+        Dim salt(15) As Byte
+        If InStr(stored, ":") = 0 Then
+            System.Security.Cryptography.RandomNumberGenerator.Create().GetBytes(salt)
+        Else
+            salt = Convert.FromBase64String(Split(stored, ":")(0))
+        End If
+        Dim kdf As New System.Security.Cryptography.Rfc2898DeriveBytes(UCase(password), salt, 100000, System.Security.Cryptography.HashAlgorithmName.SHA256)
+        Return Convert.ToBase64String(salt) & ":" & Convert.ToBase64String(kdf.GetBytes(32))
+    End Function
 
     Private Sub TextBox2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox2.TextChanged
 

@@ -57,8 +57,7 @@ Public Class Form5
             ' Output mode truncates catfile.bal before the new order is written.
             FileOpen(1, CurDir() + "\identity\catfile.bal", OpenMode.Output)
             For j = 1 To ListBox2.Items.Count
-                Replace(ListBox2.Items(j - 1), """", "#'#")
-                PrintLine(1, ListBox2.Items(j - 1))
+                PrintLine(1, """" + Replace(ListBox2.Items(j - 1), """", "#'#") + """")
             Next
             FileClose(1)
             MsgBox("Save Completed")
@@ -180,9 +179,8 @@ Public Class Form5
         Input(1, curcat)
         curcat = Replace(curcat, "#'#", """")
         FileClose(1)
-        ' This is a prefix test: curcat "Dog" with the label "Dogs Category Item List" counts as a
-        ' match, so nothing reloads.
-        If Not Mid(Label1.Text, 1, Len(curcat)) = curcat And RadioButton2.Checked Then
+        ' The whole label is compared, so a change from "Dogs" to "Dog" reloads too.
+        If Not Label1.Text = curcat + " Category Item List" And RadioButton2.Checked Then
             Label1.Text = curcat + " Category Item List"
             Label2.Text = "New Order"
             ' A reload drops any new order that has not been saved.

@@ -14,6 +14,8 @@ Public Class MainWindowTests
         Assert.False(f.Button2.Visible)
         Assert.Equal(Today.AddDays(30), CDate(Read("C:/Program Files/WS/LDtck").Trim()))
         Assert.Equal("OPEN", Read("C:/Program Files/WS/LDtck2").Trim())
+        Put("seq", "0")
+        Assert.NotNull(Started().PictureBox1.Image)
         Put("user.bal", "Admin")
         Assert.True(Started().Button2.Visible)
     End Sub
@@ -39,7 +41,7 @@ Public Class MainWindowTests
     Sub L2_BrowseCategoryQuestionAnswerAndBack()
         Dim f As Form1 = Started()
         Choose(f, "Getting Started")
-        Assert.Equal("Getting Started", Read("identity/curcat.bal").Trim())
+        Assert.Equal("""Getting Started""", Read("identity/curcat.bal").Trim())
         Assert.Contains("What is LittleDoc?", Items(f.ListBox1))
         Choose(f, "What is LittleDoc?")
         Assert.Equal("Hello Anonymous! Pick a question to read its answer.", f.RichTextBox1.Text)
@@ -138,9 +140,14 @@ Public Class MainWindowTests
         Dim f As Form1 = Started()
         Run(Sub() f.Button2.PerformClick(), Click("OK"))
         Assert.StartsWith("Hello!  You should create a password", Messages(0))
-        Assert.Contains(Application.OpenForms.Cast(Of Form)(), Function(w) TypeOf w Is Form2)
+        Dim shop As Form2 = Application.OpenForms.OfType(Of Form2)().Single()
+        shop.ListBox1.SelectedItem = "Create Lab Password"
+        shop.Button1.PerformClick()
+        Dim pw As Form3 = Application.OpenForms.OfType(Of Form3)().Single()
+        pw.TextBox1.Text = "Open, sesame "
+        pw.TextBox2.Text = "Open, sesame "
+        pw.Button1.PerformClick()
         CloseForms()
-        Put("ltech.bal", "secret")
         f = Started()
         f.Button2.PerformClick()
         Dim ask As Form3 = Application.OpenForms.OfType(Of Form3)().Single()
@@ -149,8 +156,8 @@ Public Class MainWindowTests
         Run(Sub() ask.Button1.PerformClick(), Click("OK"))
         Assert.Equal("Incorrect password.  Access Denied.", Messages(0))
         Assert.Empty(Application.OpenForms.OfType(Of Form2)())
-        ask.TextBox1.Text = "SECRET"
-        ask.Button1.PerformClick()
+        ask.TextBox1.Text = "OPEN, SESAME "
+        Run(Sub() ask.Button1.PerformClick())
         Assert.Single(Application.OpenForms.OfType(Of Form2)())
     End Sub
 End Class

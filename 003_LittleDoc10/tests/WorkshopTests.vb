@@ -25,17 +25,20 @@ Public Class WorkshopTests
 
     <Fact>
     Sub W1_SortOperationsSavesOnlyWhenEveryEntryIsMoved()
+        Put("catfile.bal", "Getting Started", "Recipes", """Soups, Stews""")
         Apply("Sort Operations", Nothing, Nothing)
         Dim sort As Form5 = Application.OpenForms.OfType(Of Form5)().Single()
-        Assert.Equal({"Getting Started", "Recipes"}, Items(sort.ListBox1))
+        Assert.Equal({"Getting Started", "Recipes", "Soups, Stews"}, Items(sort.ListBox1))
         sort.ListBox1.SelectedItem = "Recipes"
         sort.Button1.PerformClick()
         Run(Sub() sort.MenuItem2.PerformClick(), Click("OK"))
         Assert.Equal("You must include all items in the new sort list before saving settings", Messages(0))
-        sort.ListBox1.SelectedItem = "Getting Started"
-        sort.Button1.PerformClick()
+        For Each c As String In {"Soups, Stews", "Getting Started"}
+            sort.ListBox1.SelectedItem = c
+            sort.Button1.PerformClick()
+        Next
         Run(Sub() sort.MenuItem2.PerformClick(), Click("OK"))
-        Assert.Equal({"Recipes", "Getting Started"}, IO.File.ReadAllLines("identity/catfile.bal"))
+        Assert.Equal({"""Recipes""", """Soups, Stews""", """Getting Started"""}, IO.File.ReadAllLines("identity/catfile.bal"))
         Current("Recipes")
         sort.RadioButton2.Checked = True
         Assert.Equal({"Boil an egg", "Make tea"}, Items(sort.ListBox1))
@@ -180,7 +183,7 @@ Public Class WorkshopTests
         Assert.Equal("Click the category you want in the Response List.", Messages(0))
         Assert.Equal({"Recipes", "INTERNETCOM", "EMAILCOM", "COMMANDFILE", "SOUNDCOM"}, Items(w.ListBox2))
         w.ListBox2.SelectedItem = "Recipes"
-        Assert.Equal("Recipes", Read("identity/curcat.bal").Trim())
+        Assert.Equal("""Recipes""", Read("identity/curcat.bal").Trim())
         Apply("Current Category", Nothing, Nothing, Click("OK"))
         Assert.Equal({"Recipes"}, Items(w.ListBox2))
     End Sub
@@ -195,10 +198,11 @@ Public Class WorkshopTests
         Run(Sub() pw.Button1.PerformClick(), Click("OK"))
         Assert.Equal("Password did not match. Try Again.", Messages(0))
         Assert.Equal("", Read("identity/ltech.bal"))
-        pw.TextBox1.Text = "abc"
-        pw.TextBox2.Text = "abc"
+        pw.TextBox1.Text = "Open, sesame "
+        pw.TextBox2.Text = "Open, sesame "
         pw.Button1.PerformClick()
-        Assert.Equal("abc", Read("identity/ltech.bal").Trim())
+        Assert.NotEqual("", Read("identity/ltech.bal").Trim())
+        Assert.DoesNotContain("sesame", Read("identity/ltech.bal").ToLower())
     End Sub
 
     <Fact>
@@ -209,10 +213,10 @@ Public Class WorkshopTests
         Assert.Equal("Sorry, try a different name, that one is already special to me.", Messages(0))
         Apply("Add Category", "", Nothing, Click("OK"))
         Assert.Equal("Type in the new category name you want to create.", Messages(0))
-        Apply("Add Category", "Garden", Nothing)
-        Assert.True(File.Exists("identity/Garden/ansfiles") And File.Exists("identity/Garden/perm.bal"))
-        Assert.Equal("Garden", IO.File.ReadAllLines("identity/catfile.bal").Last())
-        Assert.Contains("Garden", Items(w.ListBox2))
+        Apply("Add Category", "Soups, Stews", Nothing)
+        Assert.True(File.Exists("identity/Soups, Stews/ansfiles") And File.Exists("identity/Soups, Stews/perm.bal"))
+        Assert.Equal("""Soups, Stews""", IO.File.ReadAllLines("identity/catfile.bal").Last())
+        Assert.Contains("Soups, Stews", Items(w.ListBox2))
     End Sub
 
     <Fact>
@@ -227,7 +231,7 @@ Public Class WorkshopTests
         Assert.True(Directory.Exists("identity/Recipes"))
         Apply("Delete Category", "Recipes", Nothing, Click("Yes"))
         Assert.False(Directory.Exists("identity/Recipes"))
-        Assert.Equal({"Getting Started"}, IO.File.ReadAllLines("identity/catfile.bal"))
+        Assert.Equal({"""Getting Started"""}, IO.File.ReadAllLines("identity/catfile.bal"))
     End Sub
 
     <Fact>
