@@ -1,5 +1,4 @@
 using Microsoft.VisualBasic;
-using Microsoft.VisualBasic.CompilerServices;
 using System;
 using System.ComponentModel;
 using System.Diagnostics;
@@ -49,17 +48,11 @@ namespace calmindst
 
 		private void Form1_Load(object sender, EventArgs e)
 		{
-			FileSystem.FileOpen(1, FileSystem.CurDir() + "\\fs", OpenMode.Output, OpenAccess.Default, OpenShare.Default, -1);
-			FileSystem.PrintLine(1, new object[]
-			{
-				2
-			});
-			FileSystem.FileClose(new int[]
-			{
-				1
-			});
+			FileSystem.FileOpen(1, FileSystem.CurDir() + "\\fs", OpenMode.Output);
+			FileSystem.PrintLine(1, 2);
+			FileSystem.FileClose(1);
 			Process.Start(FileSystem.CurDir() + "\\calmind.lnk");
-			ProjectData.EndApp();
+			Environment.Exit(0);
 		}
 	}
 }
