@@ -20,8 +20,8 @@ Public Class Form1
     End Sub
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim otm As DateTime
-        Dim tmo As DateTime
+        Dim reminddate As DateTime
+        Dim starttime As DateTime
         Dim form2 As Form2 = New Form2
         Dim fs As Integer
         Dim starter As String
@@ -32,17 +32,17 @@ Public Class Form1
                 Input(1, fs)
                 FileClose(1)
                 FileOpen(1, CurDir() & "\apstrt", OpenMode.Input, OpenAccess.Default, OpenShare.Default)
-                Input(1, tmo)
+                Input(1, starttime)
                 FileClose(1)
                 ' An apstrt older than two hours with fs 43 or 2 means a timed restart. The start
                 ' time is renewed and fs set to 1, then the timer starts without the normal
                 ' startup steps.
-                If tmo < (Now.Subtract(System.TimeSpan.FromHours(2))) Then
+                If starttime < (Now.Subtract(System.TimeSpan.FromHours(2))) Then
                     If fs = 43 Or fs = 2 Then
                         Try
-                            tmo = Now()
+                            starttime = Now()
                             FileOpen(1, CurDir() & "\apstrt", OpenMode.Output, OpenAccess.Default, OpenShare.Default)
-                            PrintLine(1, tmo)
+                            PrintLine(1, starttime)
                             FileClose(1)
                             fs = 1
                             FileOpen(1, CurDir() & "\fs", OpenMode.Output, OpenAccess.Default, OpenShare.Default)
@@ -67,10 +67,10 @@ Public Class Form1
                             ' The loop keeps the last date in reminddate.
                             FileOpen(12, CurDir() & "\reminddate", OpenMode.Input, OpenAccess.Default, OpenShare.Default)
                             Do While Not EOF(12)
-                                Input(12, otm)
+                                Input(12, reminddate)
                             Loop
                             FileClose(12)
-                            form2.DateTimePicker1.Value = otm
+                            form2.DateTimePicker1.Value = reminddate
                             Timer1.Enabled = False
                             form2.ShowDialog()
                             ' GetProcessesByName includes this process, so Count is the array
@@ -124,10 +124,10 @@ Public Class Form1
                 form2.Label2.Text = "Message"
                 FileOpen(12, CurDir() & "\reminddate", OpenMode.Input, OpenAccess.Default, OpenShare.Default)
                 Do While Not EOF(12)
-                    Input(12, otm)
+                    Input(12, reminddate)
                 Loop
                 FileClose(12)
-                form2.DateTimePicker1.Value = otm
+                form2.DateTimePicker1.Value = reminddate
                 Timer1.Enabled = False
                 form2.ShowDialog()
                 End
@@ -145,9 +145,9 @@ Public Class Form1
         ' Opening audio.txt for Output truncates it on every full start.
         FileOpen(25, CurDir() & "\audio.txt", OpenMode.Output, OpenAccess.Default, OpenShare.Default)
         FileClose(25)
-        tmo = Now()
+        starttime = Now()
         FileOpen(1, CurDir() & "\apstrt", OpenMode.Output, OpenAccess.Default, OpenShare.Default)
-        PrintLine(1, tmo)
+        PrintLine(1, starttime)
         FileClose(1)
         Call setupques()
         ' The Startup folder path comes from the user's Shell Folders key. The shortcut is copied
@@ -207,13 +207,13 @@ Public Class Form1
     Private Sub Timer1_Tick(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
 
 
-        Dim startup As Date
+        Dim starttime As Date
         Dim form2 As Form2 = New Form2
 
-        Dim runningProcesses2 As System.Diagnostics.Process() = System.Diagnostics.Process.GetProcessesByName("calmind")
-        Dim Count2 As Integer = runningProcesses2.GetUpperBound(0)
-        Count2 = Count2 + 1
-        If Count2 = 1 Then
+        Dim runningProcesses As System.Diagnostics.Process() = System.Diagnostics.Process.GetProcessesByName("calmind")
+        Dim Count As Integer = runningProcesses.GetUpperBound(0)
+        Count = Count + 1
+        If Count = 1 Then
 
 
             ' fs = 3 marks that a tick ran. The next single-copy start resets it to 1.
@@ -223,18 +223,17 @@ Public Class Form1
             ' Ticks arrive on the UI thread and ShowDialog pumps messages, so the timer is stopped
             ' to keep ticks from re-entering while the dialog is open.
             Timer1.Enabled = False
-            Dim expDate1 As Date = Now.Date
-            Call quecheck2(expDate1)
+            Call quecheck(Now.Date)
             checkexpire()
             Timer1.Enabled = True
 
         End If
         FileOpen(1, CurDir() & "\apstrt", OpenMode.Input, OpenAccess.Default, OpenShare.Default)
-        Input(1, startup)
+        Input(1, starttime)
         FileClose(1)
         ' Once apstrt is more than two hours old, a new copy is launched and this one ends. fs =
         ' 43 tells the new copy, in Form1_Load, that this is a restart.
-        If startup < (Now.Subtract(System.TimeSpan.FromHours(2))) Then
+        If starttime < (Now.Subtract(System.TimeSpan.FromHours(2))) Then
             FileOpen(1, CurDir() & "\fs", OpenMode.Output, OpenAccess.Default, OpenShare.Default)
             PrintLine(1, 43)
             FileClose(1)
@@ -250,7 +249,7 @@ Public Class Form1
     ''' written to tempq, which then replaces que.txt. The caller passes Now.Date, so any entry
     ''' dated today counts, whatever its time.
     ''' </summary>
-    Private Sub quecheck2(ByVal d2 As DateTime)
+    Private Sub quecheck(ByVal d2 As DateTime)
 
         Dim m4 As String
         Dim d3 As DateTime
@@ -300,23 +299,23 @@ Public Class Form1
     ''' then removes the shown messages from the log and decides from fs whether to show the dialog.
     ''' </summary>
     Private Sub checkexpire()
-        Dim filereader2 As SoundClass = New SoundClass
+        Dim soundplayer As SoundClass = New SoundClass
         ' Holds due message texts, used later to strip them from messagelog.txt.
-        Dim audios(5000) As String
-        Dim dng As Integer
+        Dim duemessages(5000) As String
+        Dim duecount As Integer
         Dim tomsg2 As String
         Dim d2 As DateTime
         Dim d3 As DateTime
 
         Dim fs As Integer
         Dim form2 As Form2 = New Form2
-        Dim vc As Integer
-        Dim tomsg4 As String
-        Dim sss As Integer
-        Dim dyup As Integer
-        Dim hjh As Integer
+        Dim audioplayed As Integer
+        Dim audiopath As String
+        Dim showncount As Integer
+        Dim matched As Integer
+        Dim i As Integer
         Me.Visible = False
-        dng = 0
+        duecount = 0
 
 
         form2.RichTextBox1.Visible = True
@@ -330,10 +329,9 @@ Public Class Form1
         Else
             GoTo skip1
         End If
-go1a:
         Try
             'open current queue for input
-            sss = 0
+            showncount = 0
             FileOpen(8, CurDir() & "\messagelog.txt", OpenMode.Input, OpenAccess.Default, OpenShare.Default)
             Do While Not EOF(8)
                 'get current date
@@ -343,9 +341,9 @@ go1a:
                 tomsg2 = Replace(tomsg2, "#'#", """")
                 'compare current date to message date 
                 If d2 <= d3 Then
-                    sss = sss + 1
+                    showncount = showncount + 1
                     form2.RichTextBox1.Text.Trim()
-                    If sss > 1 Then
+                    If showncount > 1 Then
                         form2.RichTextBox1.Text = form2.RichTextBox1.Text & vbCrLf & vbCrLf
                         form2.RichTextBox1.Text = form2.RichTextBox1.Text & tomsg2
                     Else
@@ -353,8 +351,8 @@ go1a:
                     End If
 
                     form2.DateTimePicker1.Value = d2
-                    audios(dng) = tomsg2
-                    dng = dng + 1
+                    duemessages(duecount) = tomsg2
+                    duecount = duecount + 1
                 End If
             Loop
             FileClose(8)
@@ -370,31 +368,31 @@ skip1:
                     FileOpen(26, CurDir() & "\audtmp", OpenMode.Output, OpenAccess.Default, OpenShare.Default)
                     FileClose(26)
                 End If
-                vc = 0
+                audioplayed = 0
                 FileOpen(25, CurDir() & "\audio que.txt", OpenMode.Input, OpenAccess.Default, OpenShare.Default)
                 FileOpen(26, CurDir() & "\audtmp", OpenMode.Append, OpenAccess.Default, OpenShare.Default)
                 FileOpen(27, CurDir() & "\tmpa", OpenMode.Output, OpenAccess.Default, OpenShare.Default)
                 Do While Not EOF(25)
                     'get current date
                     d3 = Now()
-                    Input(25, tomsg4)
+                    Input(25, audiopath)
                     Input(25, d2)
                     'compare current date to message date 
                     If d2 <= d3 Then
                         ' Embedded quotes are stored as #'# in the queue files, so they are
                         ' restored only for playback, then escaped again before logging.
-                        tomsg4 = Replace(tomsg4, "#'#", """")
+                        audiopath = Replace(audiopath, "#'#", """")
                         Try
-                            filereader2.PlaySoundFile(tomsg4)
+                            soundplayer.PlaySoundFile(audiopath)
                         Catch
                         End Try
-                        vc = 1
-                        tomsg4 = Replace(tomsg4, """", "#'#")
-                        PrintLine(26, """" & tomsg4 & """")
+                        audioplayed = 1
+                        audiopath = Replace(audiopath, """", "#'#")
+                        PrintLine(26, """" & audiopath & """")
                     Else
                         ' Entries that are not yet due are written back still in their #'# form,
                         ' because only due entries were unescaped.
-                        PrintLine(27, """" & tomsg4 & """")
+                        PrintLine(27, """" & audiopath & """")
                         PrintLine(27, d2)
                     End If
                 Loop
@@ -415,9 +413,8 @@ skip1:
         'popup display message
 
         If form2.RichTextBox1.Text <> "" Then
-' This rewrites messagelog.txt without the messages just gathered for display, matched by text.
-' Records with the same text as a due message are dropped too.
-go1:
+            ' This rewrites messagelog.txt without the messages just gathered for display, matched by text.
+            ' Records with the same text as a due message are dropped too.
             Try
                 FileOpen(8, CurDir() & "\messagelog.txt", OpenMode.Input, OpenAccess.Default, OpenShare.Default)
                 Do While Not EOF(8)
@@ -425,13 +422,13 @@ go1:
                     Input(8, d2)
                     tomsg2 = Replace(tomsg2, "#'#", """")
                     'open temp que for append
-                    dyup = 0
-                    For hjh = 0 To dng
-                        If audios(hjh) = tomsg2 Then
-                            dyup = 1
+                    matched = 0
+                    For i = 0 To duecount
+                        If duemessages(i) = tomsg2 Then
+                            matched = 1
                         End If
                     Next
-                    If dyup = 0 Then
+                    If matched = 0 Then
                         FileOpen(9, CurDir() & "\tempm", OpenMode.Append, OpenAccess.Default, OpenShare.Default)
 
                         tomsg2 = Replace(tomsg2, """", "#'#")
@@ -448,12 +445,12 @@ go1:
                 FileClose(9)
                 System.IO.File.Delete(CurDir() & "\tempm")
                 MsgBox("Error getting qued today")
-                ' The log is then kept as it is: with dyup 0 it is neither truncated nor replaced.
-                dyup = 0
+                ' The log is then kept as it is: with matched 0 it is neither truncated nor replaced.
+                matched = 0
             End Try
-            ' dyup holds the result for the last record read. With no tempm, every record matched
+            ' matched holds the result for the last record read. With no tempm, every record matched
             ' a due message, so the log is truncated.
-            If System.IO.File.Exists(CurDir() & "\tempm") = False And dyup = 1 Then
+            If System.IO.File.Exists(CurDir() & "\tempm") = False And matched = 1 Then
                 Try
                     FileOpen(9, CurDir() & "\messagelog.txt", OpenMode.Output, OpenAccess.Default, OpenShare.Default)
                     FileClose(9)
@@ -475,7 +472,7 @@ go1:
         FileClose(1)
         If fs = 2 Then
 
-            If vc > 0 Or sss > 0 Then
+            If audioplayed > 0 Or showncount > 0 Then
                 form2.ShowDialog()
             End If
         Else
@@ -490,7 +487,7 @@ go1:
                 form2.ShowDialog()
             Else
                 If fs = 3 Then
-                    If vc > 0 Or sss > 0 Then
+                    If audioplayed > 0 Or showncount > 0 Then
                         form2.ShowDialog()
                     End If
                 End If

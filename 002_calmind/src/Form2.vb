@@ -59,7 +59,7 @@ Public Class Form2
             Exit Sub
         End If
         If RichTextBox1.Text <> "" Then
-100:        Try
+            Try
                 ' Example: now is 10:00 AM and the picker says 3:00 PM today. Then tdate equals
                 ' currentdate and the text goes to messagelog.txt. A pick on any later day falls
                 ' through to que.txt.
@@ -261,7 +261,7 @@ Public Class Form2
         Catch ex As Exception
             FileClose(10)
         End Try
-100:    Try
+        Try
             FileOpen(10, CurDir() & "\que.txt", OpenMode.Input)
             Do While EOF(10) = False
                 Input(10, tmsg)
@@ -299,7 +299,7 @@ Public Class Form2
         Dim buttonstyle As MsgBoxStyle
         Dim title As String
         Dim msgoutcome As MsgBoxResult
-100:    Try
+        Try
             FileOpen(10, CurDir() & "\messagelog.txt", OpenMode.Input)
             FileOpen(11, CurDir() & "\tempd", OpenMode.Output)
             Do While EOF(10) = False
@@ -336,7 +336,7 @@ Public Class Form2
             FileClose(10)
             FileClose(11)
         End Try
-101:    Try
+        Try
             FileOpen(10, CurDir() & "\que.txt", OpenMode.Input)
             FileOpen(11, CurDir() & "\tempd", OpenMode.Output)
             Do While EOF(10) = False
@@ -371,7 +371,7 @@ Public Class Form2
             FileClose(10)
             FileClose(11)
         End Try
-102:    Try
+        Try
             ' Windows file names ignore case, so "Audio que.txt" is the same file as "audio
             ' que.txt".
             FileOpen(10, CurDir() & "\Audio que.txt", OpenMode.Input)
@@ -431,11 +431,9 @@ Public Class Form2
     ''' which keeps Button1's Mid prefix strip accurate.
     ''' </summary>
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
-        Dim strCurrentFolder As String
         Dim openFileDialog1 As New OpenFileDialog
         Dim tempaudio As String
         tempaudio = ""
-        strCurrentFolder = CurDir()
         If IO.File.Exists(CurDir() & "\audio.txt") = True Then
             FileOpen(25, CurDir() & "\audio.txt", OpenMode.Input)
             Do While EOF(25) = False
@@ -450,21 +448,21 @@ Public Class Form2
             MsgBox("Only one audio message allowed per entry.")
         End If
         If tempaudio = "" Then
-20:         openFileDialog1.Multiselect = False
-21:         openFileDialog1.Filter = "Sound Files (*.wav) |*.wav"
-22:         openFileDialog1.Title = "Select An Audio Message File"
-23:         openFileDialog1.InitialDirectory = "C:\"
-24:         openFileDialog1.RestoreDirectory = True
-25:         If openFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-26:             tempaudio = openFileDialog1.FileName
-100:            FileOpen(23, CurDir() & "\Audio.txt", OpenMode.Output)
+            openFileDialog1.Multiselect = False
+            openFileDialog1.Filter = "Sound Files (*.wav) |*.wav"
+            openFileDialog1.Title = "Select An Audio Message File"
+            openFileDialog1.InitialDirectory = "C:\"
+            openFileDialog1.RestoreDirectory = True
+            If openFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
+                tempaudio = openFileDialog1.FileName
+                FileOpen(23, CurDir() & "\Audio.txt", OpenMode.Output)
                 tempaudio = Replace(tempaudio, """", "#'#")
-101:            PrintLine(23, """" & tempaudio & """")
-103:            FileClose(23)
-104:            RichTextBox1.Text = tempaudio & RichTextBox1.Text
-105:            RichTextBox1.SelectionLength = Len(tempaudio)
-106:            RichTextBox1.SelectionColor = Color.Red
-108:            RichTextBox1.SelectionProtected = True
+                PrintLine(23, """" & tempaudio & """")
+                FileClose(23)
+                RichTextBox1.Text = tempaudio & RichTextBox1.Text
+                RichTextBox1.SelectionLength = Len(tempaudio)
+                RichTextBox1.SelectionColor = Color.Red
+                RichTextBox1.SelectionProtected = True
             End If
         End If
     End Sub
@@ -489,12 +487,12 @@ Public Class Form2
         Dim tmsg As String
         Dim Tmsg1 As String
         Dim tdate As Date
-        Dim N() As System.Diagnostics.Process
+        Dim runningProcesses() As System.Diagnostics.Process
         Dim NumProc As Integer
-        N = System.Diagnostics.Process.GetProcessesByName("calmind")
+        runningProcesses = System.Diagnostics.Process.GetProcessesByName("calmind")
         ' GetUpperBound(0) + 1 is the number of processes named calmind. Example: two running
         ' copies give upper bound 1, so the count is 2. An empty array gives -1 + 1 = 0.
-        NumProc = N.GetUpperBound(0)
+        NumProc = runningProcesses.GetUpperBound(0)
         NumProc = NumProc + 1
         If Button2.Text = "Exit" Or Label2.Text = "Double click enteries to delete" Then
             ListBox1.Visible = False
