@@ -21,7 +21,7 @@ Public Class Form1
         'open product name and set to text property
         FileOpen(1, CurDir() + "\identity\prodtitle.bal", OpenMode.Input)
         Dim x As String
-        Dim testInput As Long
+        Dim framecount As Long
         Input(1, x)
         x = Replace(x, "#'#", """")
         FileClose(1)
@@ -29,16 +29,16 @@ Public Class Form1
         'load splash screen
         x = ""
         FileOpen(1, CurDir() + "\identity\seq", OpenMode.Input)
-        Dim visitcount As Long
-        Dim animate As Integer
+        Dim framehold As Long
+        Dim animation As Integer
         Do Until EOF(1)
-            Input(1, testInput)
-            If testInput > 0 Then
+            Input(1, framecount)
+            If framecount > 0 Then
 
                 Input(1, x)
                 x = Replace(x, "#'#", """")
-                Input(1, animate)
-                Input(1, visitcount)
+                Input(1, animation)
+                Input(1, framehold)
 
             End If
         Loop
@@ -53,17 +53,17 @@ Public Class Form1
         'determine and set to proper save privleges for this screen
         FileOpen(1, CurDir() + "\identity\seg.bal", OpenMode.Input)
 
-        Dim userid1, userid As String
-        Input(1, userid1)
-        userid1 = Replace(userid1, "#'#", """")
-        Input(1, userid1)
-        userid1 = Replace(userid1, "#'#", """")
+        Dim specialname, userid As String
+        Input(1, specialname)
+        specialname = Replace(specialname, "#'#", """")
+        Input(1, specialname)
+        specialname = Replace(specialname, "#'#", """")
         FileClose(1)
         FileOpen(1, CurDir() + "\identity\user.bal", OpenMode.Input)
         Input(1, userid)
         userid = Replace(userid, "#'#", """")
         FileClose(1)
-        If userid = userid1 Then
+        If userid = specialname Then
             Button2.Visible = True
         Else
             Button2.Visible = False
@@ -186,7 +186,7 @@ Public Class Form1
         Dim b As Integer
         Dim answerinfo As String
         Dim chkact As String
-        Dim curseek As New SoundClass()
+        Dim soundplayer As New SoundClass()
 
 
         temp = ListBox1.SelectedItem
@@ -370,7 +370,7 @@ Public Class Form1
                                         End Try
                                     ElseIf commandname = "SOUNDCOM" Then
                                         Try
-                                            curseek.PlaySoundFile(curitem)
+                                            soundplayer.PlaySoundFile(curitem)
                                         Catch
                                         End Try
                                     End If
@@ -452,59 +452,59 @@ Public Class Form1
     End Sub
 
     Friend Shared Sub pictureboxanimate(ByVal PictureBox1 As PictureBox)
-        Dim curfile, tempitem As String
-        Dim curpos, visitcount As Long
-        Dim curcount As Integer
+        Dim curfile, frameprefix As String
+        Dim curpos, framecount As Long
+        Dim animation As Integer
         Dim I, J As Integer
-        Dim curtime As Long
+        Dim framehold As Long
         On Error GoTo resume10
         FileOpen(1, CurDir() + "\identity\seq", OpenMode.Input)
         Do Until EOF(1)
-            Input(1, visitcount)
-            If visitcount > 0 Then
-                Input(1, tempitem)
-                tempitem = Replace(tempitem, "#'#", """")
-                Input(1, curcount)
-                Input(1, curtime)
+            Input(1, framecount)
+            If framecount > 0 Then
+                Input(1, frameprefix)
+                frameprefix = Replace(frameprefix, "#'#", """")
+                Input(1, animation)
+                Input(1, framehold)
 
             End If
         Loop
         FileClose(1)
-        If visitcount > 0 Then
+        If framecount > 0 Then
 
 
-            Select Case curcount
+            Select Case animation
                 'countdown
                 Case 1
-                    For I = visitcount To 1 Step -1
-                        curfile = CurDir() & "\identity\animate\" & tempitem & I & ".jpg"
-                        For J = 0 To curtime
+                    For I = framecount To 1 Step -1
+                        curfile = CurDir() & "\identity\animate\" & frameprefix & I & ".jpg"
+                        For J = 0 To framehold
                             PictureBox1.Image = Image.FromFile(curfile)
                             PictureBox1.Refresh()
                         Next
                     Next
                     'countup
                 Case 2
-                    For I = 1 To visitcount
-                        curfile = CurDir() & "\identity\animate\" & tempitem & I & ".jpg"
-                        For J = 0 To curtime
+                    For I = 1 To framecount
+                        curfile = CurDir() & "\identity\animate\" & frameprefix & I & ".jpg"
+                        For J = 0 To framehold
                             PictureBox1.Image = Image.FromFile(curfile)
                             PictureBox1.Refresh()
                         Next
                     Next
                     'down up
                 Case 3
-                    For I = 1 To visitcount
-                        curfile = CurDir() & "\identity\animate\" & tempitem & I & ".jpg"
-                        For J = 0 To curtime
+                    For I = 1 To framecount
+                        curfile = CurDir() & "\identity\animate\" & frameprefix & I & ".jpg"
+                        For J = 0 To framehold
                             PictureBox1.Image = Image.FromFile(curfile)
                             PictureBox1.Refresh()
                         Next
                     Next
 
-                    For I = visitcount To 1 Step -1
-                        curfile = CurDir() & "\identity\animate\" & tempitem & I & ".jpg"
-                        For J = 0 To curtime
+                    For I = framecount To 1 Step -1
+                        curfile = CurDir() & "\identity\animate\" & frameprefix & I & ".jpg"
+                        For J = 0 To framehold
                             PictureBox1.Image = Image.FromFile(curfile)
                             PictureBox1.Refresh()
                         Next
@@ -515,14 +515,14 @@ Public Class Form1
                     Input(1, curpos)
                     FileClose(1)
                     curpos = curpos + 1
-                    If curpos > visitcount Then
+                    If curpos > framecount Then
                         curpos = 1
                     End If
                     FileOpen(1, CurDir() & "\identity\curcount", OpenMode.Output)
                     PrintLine(1, curpos)
                     FileClose(1)
-                    curfile = CurDir() & "\identity\animate\" & tempitem & curpos & ".jpg"
-                    For J = 0 To curtime
+                    curfile = CurDir() & "\identity\animate\" & frameprefix & curpos & ".jpg"
+                    For J = 0 To framehold
                         PictureBox1.Image = Image.FromFile(curfile)
                         PictureBox1.Refresh()
                     Next
@@ -533,20 +533,20 @@ Public Class Form1
                     Input(1, curpos)
                     FileClose(1)
                     If curpos = 1 Then
-                        For I = visitcount To 1 Step -1
-                            curfile = CurDir() & "\identity\animate\" & tempitem & I & ".jpg"
-                            For J = 0 To curtime
+                        For I = framecount To 1 Step -1
+                            curfile = CurDir() & "\identity\animate\" & frameprefix & I & ".jpg"
+                            For J = 0 To framehold
                                 PictureBox1.Image = Image.FromFile(curfile)
                                 PictureBox1.Refresh()
                             Next
                         Next
                         FileOpen(1, CurDir() & "\identity\curcount", OpenMode.Output)
-                        PrintLine(1, visitcount)
+                        PrintLine(1, framecount)
                         FileClose(1)
                     Else
-                        For I = 1 To visitcount
-                            curfile = CurDir() & "\identity\animate\" & tempitem & I & ".jpg"
-                            For J = 0 To curtime
+                        For I = 1 To framecount
+                            curfile = CurDir() & "\identity\animate\" & frameprefix & I & ".jpg"
+                            For J = 0 To framehold
                                 PictureBox1.Image = Image.FromFile(curfile)
                                 PictureBox1.Refresh()
                             Next

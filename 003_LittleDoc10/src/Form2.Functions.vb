@@ -11,25 +11,21 @@ Partial Public Class Form2
             Dim seg As String
             Dim ii As Integer
             Dim dirx As Integer
-            Dim our1 As New SoundClass
-            Dim title As String
+            Dim soundplayer As New SoundClass
+            Dim segfield As String
             Dim op As Double
-            Dim idle As String
             Dim ansfiledat As Object
             Dim perm As String
-            Dim sselect As String
+            Dim ansfile As String
             Dim response2 As Microsoft.VisualBasic.MsgBoxResult
             Dim hold1 As String
             Dim permdat As String
             Dim namedat As String
             Dim msgdat As String
-            Dim tempo As String
             Dim checkstring As String
-            Dim suchlux As Integer
-            Dim extension As String
+            Dim refusal As Integer
+            Dim commandname As String
             Dim comdat As String
-            Dim pdat As String
-            Dim qdat As String
             Dim checker As String
             Dim message As String
             Dim style1 As Microsoft.VisualBasic.MsgBoxStyle
@@ -48,7 +44,7 @@ Partial Public Class Form2
             FileClose(1)
 
             'place field delimiter in fields in TextBox1 and RichTextBox1
-            suchlux = 0
+            refusal = 0
 
             ' Both boxes are encoded before any check. Everything from here on compares and writes
             ' the encoded text, so a quote typed by the user is stored as #'#.
@@ -56,8 +52,6 @@ Partial Public Class Form2
             RichTextBox1.Text = Replace(RichTextBox1.Text, Chr(34), "#'#")
             'Response condition #2
             If TextBox1.Text = "" Or RichTextBox1.Text = "" Then
-            extend1:
-                idle = curdat
                 FileOpen(12, CurDir() + "\identity\seg.bal", OpenMode.Input)
                 Input(12, seg)
                 FileClose(12)
@@ -68,13 +62,13 @@ Partial Public Class Form2
                     Input(6, seg)
                     FileClose(6)
                     If seg = "On" Then
-                        our1.PlaySoundFile(CurDir() + "\Identity\readbook.wav")
+                        soundplayer.PlaySoundFile(CurDir() + "\Identity\readbook.wav")
                     End If
                 End If
                 MsgBox("Entry requires both a user selection and a response action that will trigger a command or display text.")
                 TextBox1.Text = ""
                 RichTextBox1.Text = ""
-                suchlux = 1
+                refusal = 1
             End If
             'Response condition #3
             If UCase(Mid(TextBox1.Text, 1, 15)) = "USER SELECTION:" Or UCase(Mid(TextBox1.Text, 1, 9)) = "RESPONSE:" Then
@@ -86,13 +80,13 @@ Partial Public Class Form2
                     Input(6, seg)
                     FileClose(6)
                     If seg = "On" Then
-                        our1.PlaySoundFile(CurDir() + "\Identity\takeeasy.wav")
+                        soundplayer.PlaySoundFile(CurDir() + "\Identity\takeeasy.wav")
                     End If
                 End If
                 MsgBox("You do not need to type the words User Selection: and Response: with your entries.")
                 TextBox1.Text = ""
                 RichTextBox1.Text = ""
-                suchlux = 1
+                refusal = 1
             End If
             '*******************************************************************************
             'Hasn't gone to any action, so oK to open basic file
@@ -101,13 +95,13 @@ Partial Public Class Form2
             curdat = Replace(curdat, "#'#", Chr(34))
             FileClose(14)
             'Check for mutitple commands in one response, only allow one command per response
-            ansfiledat = UCase(curdat)
+            commandname = UCase(curdat)
             '*****************************************************
             '
             '            ACTION  CHECK
             '
             '*****************************************************
-            If ansfiledat = "EMAILCOM" Then
+            If commandname = "EMAILCOM" Then
                 ' In command categories a response may hold only one line, so it is cut at the
                 ' first CR or LF. Example: "abc" & vbCrLf & "def" (length 8) breaks at op=4, 8 > 5
                 ' shows the warning, and the text becomes "abc". A lone trailing vbCrLf (length 5)
@@ -121,7 +115,7 @@ Partial Public Class Form2
                         RichTextBox1.Text() = Mid(RichTextBox1.Text, 1, op - 1)
                     End If
                 Next op
-            ElseIf ansfiledat = "COMMANDFILE" Then
+            ElseIf commandname = "COMMANDFILE" Then
                 For op = 1 To Len(RichTextBox1.Text()) Step 1
                     If Mid(RichTextBox1.Text, op, 1) = vbCr Or Mid(RichTextBox1.Text, op, 1) = vbLf Then
                         If Len(RichTextBox1.Text()) > (op + 1) Then
@@ -130,7 +124,7 @@ Partial Public Class Form2
                         RichTextBox1.Text() = Mid(RichTextBox1.Text, 1, op - 1)
                     End If
                 Next op
-            ElseIf ansfiledat = "SOUNDCOM" Then
+            ElseIf commandname = "SOUNDCOM" Then
                 For op = 1 To Len(RichTextBox1.Text()) Step 1
                     If Mid(RichTextBox1.Text, op, 1) = vbCr Or Mid(RichTextBox1.Text, op, 1) = vbLf Then
                         If Len(RichTextBox1.Text()) > (op + 1) Then
@@ -139,7 +133,7 @@ Partial Public Class Form2
                         RichTextBox1.Text() = Mid(RichTextBox1.Text, 1, op - 1)
                     End If
                 Next op
-            ElseIf ansfiledat = "INTERNETCOM" Then
+            ElseIf commandname = "INTERNETCOM" Then
                 For op = 1 To Len(RichTextBox1.Text()) Step 1
                     If Mid(RichTextBox1.Text, op, 1) = vbCr Or Mid(RichTextBox1.Text, op, 1) = vbLf Then
                         If Len(RichTextBox1.Text()) > (op + 1) Then
@@ -150,8 +144,8 @@ Partial Public Class Form2
                 Next op
             End If
             '***************************
-            If suchlux = 0 Then
-                ' suchlux is still 0 only if both checks above passed. edithold.bal was written by
+            If refusal = 0 Then
+                ' refusal is still 0 only if both checks above passed. edithold.bal was written by
                 ' Edit Record. Its first field is the user selection being edited and its second
                 ' field is the original response.
                 FileOpen(1, CurDir() + "\identity\edithold.bal", OpenMode.Input)
@@ -226,16 +220,16 @@ Partial Public Class Form2
             '
             '********************************************************
             Case "Sort Operations"
-                Dim Form4 As Form5
-                Form4 = New Form5
-                Form4.Show()
-                Form4.Focus()
+                Dim sorter As Form5
+                sorter = New Form5
+                sorter.Show()
+                sorter.Focus()
                 '**************************************************
             Case "Logo Animation Tester"
-                Dim Form3 As Form4
-                Form3 = New Form4
-                Form3.Show()
-                Form3.Focus()
+                Dim tester As Form4
+                tester = New Form4
+                tester.Show()
+                tester.Focus()
                 '***************************************************
             Case "Change Special Username"
                 ' seg.bal is rewritten field by field through tempname. Only the second field is
@@ -244,8 +238,8 @@ Partial Public Class Form2
                 FileOpen(1, CurDir() + "\identity\seg.bal", OpenMode.Input)
                 FileOpen(2, CurDir() + "\identity\tempname", OpenMode.Output)
                 Do While EOF(1) = False
-                    Input(1, title)
-                    title = Replace(title, "#'#", Chr(34))
+                    Input(1, segfield)
+                    segfield = Replace(segfield, "#'#", Chr(34))
                     op = op + 1
                     ' If seg.bal has fewer than two fields, nothing from TextBox1 is written. If
                     ' TextBox1 is empty, an empty second field is written.
@@ -254,8 +248,8 @@ Partial Public Class Form2
                         PrintLine(2, Chr(34) + TextBox1.Text + Chr(34))
                         TextBox1.Text = Replace(TextBox1.Text, "#'#", Chr(34))
                     Else
-                        title = Replace(title, Chr(34), "#'#")
-                        PrintLine(2, Chr(34) + title + Chr(34))
+                        segfield = Replace(segfield, Chr(34), "#'#")
+                        PrintLine(2, Chr(34) + segfield + Chr(34))
                     End If
                 Loop
                 FileClose(1)
@@ -313,9 +307,9 @@ Partial Public Class Form2
                             ' ansfiles, compared without regard to case.
                             FileOpen(2, CurDir() & "\Identity\" + curdat + "\ansfiles", OpenMode.Input)
                             Do While EOF(2) = False
-                                Input(2, sselect)
-                                sselect = Replace(sselect, "#'#", Chr(34))
-                                If UCase(TextBox1.Text) = UCase(sselect) Then
+                                Input(2, ansfile)
+                                ansfile = Replace(ansfile, "#'#", Chr(34))
+                                If UCase(TextBox1.Text) = UCase(ansfile) Then
                                     '*******************************************
                                     FileOpen(1, CurDir() + "\Identity\" + curdat + "\" + TextBox1.Text, OpenMode.Input)
                                     ' The destination file name is uppercased. Append mode adds to
@@ -352,9 +346,9 @@ Partial Public Class Form2
                             ' ii becomes 1 if the destination is already listed in ansfiles.
                             ii = 0
                             Do While EOF(2) = False
-                                Input(2, sselect)
-                                sselect = Replace(sselect, "#'#", Chr(34))
-                                If UCase(RichTextBox1.Text) = UCase(sselect) Then
+                                Input(2, ansfile)
+                                ansfile = Replace(ansfile, "#'#", Chr(34))
+                                If UCase(RichTextBox1.Text) = UCase(ansfile) Then
                                     ii = 1
                                 End If
                             Loop
@@ -376,9 +370,9 @@ Partial Public Class Form2
                             FileClose(2)
                             ' In the four command categories, the destination name is also
                             ' registered in the category's comfiles.
-                            extension = UCase(curdat)
+                            commandname = UCase(curdat)
                             '*******************************************************8
-                            If extension = "COMMANDFILE" Then
+                            If commandname = "COMMANDFILE" Then
                                 'checking to see if the comarand exists in the comcat.bat command catgeory
                                 ii = 0
                                 ' ii = 1 means the command is already listed in comfiles, and the
@@ -401,15 +395,15 @@ Partial Public Class Form2
                                 RichTextBox1.Text = Replace(RichTextBox1.Text, "#'#", Chr(34))
                                 FileClose(2)
 
-                            ElseIf extension = "EMAILCOM" Then
+                            ElseIf commandname = "EMAILCOM" Then
                                 'checking to see if the comarand exists in the emailcom.bat command catgeory
                                 ii = 0
 
                                 FileOpen(2, CurDir() & "\Identity\" + curdat + "\comfiles", OpenMode.Input)
                                 Do While EOF(2) = False
-                                    Input(2, pdat)
-                                    pdat = Replace(pdat, "#'#", Chr(34))
-                                    If UCase(RichTextBox1.Text) = UCase(pdat) Then
+                                    Input(2, comdat)
+                                    comdat = Replace(comdat, "#'#", Chr(34))
+                                    If UCase(RichTextBox1.Text) = UCase(comdat) Then
                                         ii = 1
                                     End If
                                 Loop
@@ -424,15 +418,15 @@ Partial Public Class Form2
                                 FileClose(2)
 
                                 'Part of routine that checks to see if record can be added to the inetcom.bat category
-                            ElseIf extension = "INTERNETCOM" Then
+                            ElseIf commandname = "INTERNETCOM" Then
                                 'checking to see if the command exists in the inetcom.bat command catgeory
                                 ii = 0
                                 FileOpen(2, CurDir() & "\Identity\" + curdat + "\comfiles", OpenMode.Input)
                                 Do While EOF(2) = False
-                                    Input(2, qdat)
-                                    qdat = Replace(qdat, "#'#", Chr(34))
+                                    Input(2, comdat)
+                                    comdat = Replace(comdat, "#'#", Chr(34))
 
-                                    If UCase(RichTextBox1.Text) = UCase(qdat) Then
+                                    If UCase(RichTextBox1.Text) = UCase(comdat) Then
                                         ii = 1
                                     End If
                                 Loop
@@ -445,7 +439,7 @@ Partial Public Class Form2
                                 PrintLine(2, Chr(34) + UCase(RichTextBox1.Text) + Chr(34))
                                 RichTextBox1.Text = Replace(RichTextBox1.Text, "#'#", Chr(34))
                                 FileClose(2)
-                            ElseIf extension = "SOUNDCOM" Then
+                            ElseIf commandname = "SOUNDCOM" Then
                                 ii = 0
                                 ' SOUNDCOM uses the same once-only check as the other command
                                 ' categories, written as ii = 0 instead of a jump.
@@ -469,8 +463,7 @@ Partial Public Class Form2
                                     ' from Identity into the category folder, overwriting any copy
                                     ' already there. The Copy throws if that source file does not
                                     ' exist, which lands in the Catch.
-                                    tempo = CurDir() + "\Identity\" + RichTextBox1.Text
-                                    System.IO.File.Copy(tempo, CurDir() & "\Identity\" + curdat + "\" + RichTextBox1.Text, True)
+                                    System.IO.File.Copy(CurDir() + "\Identity\" + RichTextBox1.Text, CurDir() & "\Identity\" + curdat + "\" + RichTextBox1.Text, True)
 
                                 End If
                             End If
@@ -507,7 +500,7 @@ moveend:
                     Input(6, seg)
                     FileClose(6)
                     If seg = "On" Then
-                        our1.PlaySoundFile(CurDir() + "\Identity\showme.wav")
+                        soundplayer.PlaySoundFile(CurDir() + "\Identity\showme.wav")
                     End If
                 End If
                 MsgBox("Click the category you want in the Response List.")
@@ -522,7 +515,7 @@ moveend:
                     Input(6, seg)
                     FileClose(6)
                     If seg = "On" Then
-                        our1.PlaySoundFile(CurDir() + "\Identity\currentcategory.wav")
+                        soundplayer.PlaySoundFile(CurDir() + "\Identity\currentcategory.wav")
                     End If
                 End If
                 MsgBox("Category shown in Response List is the current category.")
@@ -532,14 +525,14 @@ moveend:
                 Dim dirdat As String
                 Dim qtemp As String
                 Dim response_del As Microsoft.VisualBasic.MsgBoxResult
-                suchlux = 0
-                ' nod.bal lists categories that cannot be deleted. A match sets suchlux to 1.
+                refusal = 0
+                ' nod.bal lists categories that cannot be deleted. A match sets refusal to 1.
                 FileOpen(1, CurDir() + "\Identity\nod.bal", OpenMode.Input)
                 Do While EOF(1) = False
                     Input(1, dirdat)
                     dirdat = Replace(dirdat, "#'#", Chr(34))
                     If UCase(TextBox1.Text) = UCase(dirdat) Then
-                        suchlux = 1
+                        refusal = 1
                     End If
                 Loop
                 FileClose(1)
@@ -550,11 +543,11 @@ moveend:
                 ' This check runs after the nod.bal check, so the current category always reports
                 ' 2, even if it is also listed in nod.bal.
                 If UCase(TextBox1.Text) = UCase(dirdat) Then
-                    suchlux = 2
+                    refusal = 2
                 End If
                 FileClose(1)
                 'condition one
-                If suchlux = 0 And TextBox1.Text <> "" Then
+                If refusal = 0 And TextBox1.Text <> "" Then
 
 
                     message = "Are you sure you want to delete this category?"
@@ -570,7 +563,7 @@ moveend:
                         Input(6, seg)
                         FileClose(6)
                         If seg = "On" Then
-                            our1.PlaySoundFile(CurDir() + "\Identity\choice.wav")
+                            soundplayer.PlaySoundFile(CurDir() + "\Identity\choice.wav")
                         End If
                     End If
 
@@ -614,7 +607,7 @@ moveend:
                             Input(6, seg)
                             FileClose(6)
                             If seg = "On" Then
-                                our1.PlaySoundFile(CurDir() + "\Identity\nothing.wav")
+                                soundplayer.PlaySoundFile(CurDir() + "\Identity\nothing.wav")
                             End If
                         End If
                         MsgBox("Operation cancelled")
@@ -624,9 +617,9 @@ moveend:
                     showcats()
                 End If
 
-                ' The messages below fire only for their own suchlux values and only when a name
+                ' The messages below fire only for their own refusal values and only when a name
                 ' was typed. An empty name gets its own message instead.
-                If suchlux = 1 And TextBox1.Text <> "" Then
+                If refusal = 1 And TextBox1.Text <> "" Then
                     FileOpen(12, CurDir() + "\identity\seg.bal", OpenMode.Input)
                     Input(12, seg)
                     FileClose(12)
@@ -635,13 +628,13 @@ moveend:
                         Input(6, seg)
                         FileClose(6)
                         If seg = "On" Then
-                            our1.PlaySoundFile(CurDir() + "\Identity\cannot.wav")
+                            soundplayer.PlaySoundFile(CurDir() + "\Identity\cannot.wav")
                         End If
                     End If
                     MsgBox("You cannot delete this category.")
                 End If
 
-                If suchlux = 2 And TextBox1.Text <> "" Then
+                If refusal = 2 And TextBox1.Text <> "" Then
                     FileOpen(12, CurDir() + "\identity\seg.bal", OpenMode.Input)
                     Input(12, seg)
                     FileClose(12)
@@ -650,7 +643,7 @@ moveend:
                         Input(6, seg)
                         FileClose(6)
                         If seg = "On" Then
-                            our1.PlaySoundFile(CurDir() + "\Identity\switch.wav")
+                            soundplayer.PlaySoundFile(CurDir() + "\Identity\switch.wav")
                         End If
                     End If
                     MsgBox("You cannot delete the current category, switch categories and try again.")
@@ -665,7 +658,7 @@ moveend:
                         Input(6, seg)
                         FileClose(6)
                         If seg = "On" Then
-                            our1.PlaySoundFile(CurDir() + "\Identity\ouch.wav")
+                            soundplayer.PlaySoundFile(CurDir() + "\Identity\ouch.wav")
                         End If
                     End If
                     MsgBox("Enter the name of the category you want to delete")
@@ -675,7 +668,7 @@ moveend:
                 '**********************************************************************
             Case "Add Category"
                 Dim dirdat As String
-                suchlux = 0
+                refusal = 0
                 'check for category in catfile.bal file
                 FileOpen(1, CurDir() + "\Identity\catfile.bal", OpenMode.Input)
                 ' A name already listed in catfile.bal or comcat.bal sets 1, meaning the category
@@ -684,7 +677,7 @@ moveend:
                     Input(1, dirdat)
                     dirdat = Replace(dirdat, "#'#", Chr(34))
                     If UCase(TextBox1.Text) = UCase(dirdat) Then
-                        suchlux = 1
+                        refusal = 1
                     End If
                 Loop
                 FileClose(1)
@@ -694,7 +687,7 @@ moveend:
                     Input(1, dirdat)
                     dirdat = Replace(dirdat, "#'#", Chr(34))
                     If UCase(TextBox1.Text) = UCase(dirdat) Then
-                        suchlux = 1
+                        refusal = 1
                     End If
                 Loop
                 FileClose(1)
@@ -706,13 +699,13 @@ moveend:
                     Input(1, dirdat)
                     dirdat = Replace(dirdat, "#'#", Chr(34))
                     If UCase(TextBox1.Text) = UCase(dirdat) Then
-                        suchlux = 2
+                        refusal = 2
                     End If
                 Loop
                 FileClose(1)
                 ' Each check below is independent. The folder is created further down only when
-                ' suchlux is 0 and a name was typed.
-                If suchlux = 1 Then
+                ' refusal is 0 and a name was typed.
+                If refusal = 1 Then
                     FileOpen(12, CurDir() + "\identity\seg.bal", OpenMode.Input)
                     Input(12, seg)
                     FileClose(12)
@@ -721,12 +714,12 @@ moveend:
                         Input(6, seg)
                         FileClose(6)
                         If seg = "On" Then
-                            our1.PlaySoundFile(CurDir() + "\Identity\moan.wav")
+                            soundplayer.PlaySoundFile(CurDir() + "\Identity\moan.wav")
                         End If
                     End If
                     MsgBox("Sorry, that category already exists...try a different name.")
                 End If
-                If suchlux = 2 Then
+                If refusal = 2 Then
                     FileOpen(12, CurDir() + "\identity\seg.bal", OpenMode.Input)
                     Input(12, seg)
                     FileClose(12)
@@ -735,7 +728,7 @@ moveend:
                         Input(6, seg)
                         FileClose(6)
                         If seg = "On" Then
-                            our1.PlaySoundFile(CurDir() + "\Identity\moan.wav")
+                            soundplayer.PlaySoundFile(CurDir() + "\Identity\moan.wav")
                         End If
                     End If
                     MsgBox("Sorry, try a different name, that one is already special to me.")
@@ -750,14 +743,14 @@ moveend:
                         Input(6, seg)
                         FileClose(6)
                         If seg = "On" Then
-                            our1.PlaySoundFile(CurDir() + "\Identity\doright.wav")
+                            soundplayer.PlaySoundFile(CurDir() + "\Identity\doright.wav")
                         End If
                     End If
                     MsgBox("Type in the new category name you want to create.")
                 End If
 
                 'This code checks for valid input and creates a new directory+answerfiles
-                If suchlux = 0 And TextBox1.Text <> "" Then
+                If refusal = 0 And TextBox1.Text <> "" Then
                     Try
                         ' A new category starts as a folder holding copies of the blank ansfiles
                         ' and perm.bal templates. File.Copy without overwrite throws if either
@@ -785,7 +778,7 @@ moveend:
                 GoTo 2000
                 '********************************************
             Case "Add Record"
-                suchlux = 0
+                refusal = 0
 
                 FileOpen(1, CurDir() & "\identity\curcat.bal", OpenMode.Input)
                 Input(1, curdat)
@@ -807,15 +800,15 @@ moveend:
                         Input(6, seg)
                         FileClose(6)
                         If seg = "On" Then
-                            our1.PlaySoundFile(CurDir() + "\Identity\readbook.wav")
+                            soundplayer.PlaySoundFile(CurDir() + "\Identity\readbook.wav")
                         End If
                     End If
                     MsgBox("Entry requires both a user selection and a response that will execute a command or display text.")
-                    ' Clearing the boxes and setting suchlux to 1 stops the append below, and the
+                    ' Clearing the boxes and setting refusal to 1 stops the append below, and the
                     ' later checks still run on the cleared text.
                     TextBox1.Text = ""
                     RichTextBox1.Text = ""
-                    suchlux = 1
+                    refusal = 1
 
                 End If
 
@@ -829,13 +822,13 @@ moveend:
                         Input(6, seg)
                         FileClose(6)
                         If seg = "On" Then
-                            our1.PlaySoundFile(CurDir() + "\Identity\takeeasy.wav")
+                            soundplayer.PlaySoundFile(CurDir() + "\Identity\takeeasy.wav")
                         End If
                     End If
                     MsgBox("You do not need to type the words User Selection: and Response: with your entries.")
                     TextBox1.Text = ""
                     RichTextBox1.Text = ""
-                    suchlux = 1
+                    refusal = 1
                 End If
 
                 ' Multi-line responses in the four command categories are cut at the first line
@@ -844,9 +837,9 @@ moveend:
                 Input(14, curdat)
                 curdat = Replace(curdat, "#'#", Chr(34))
                 FileClose(14)
-                extension = UCase(curdat)
+                commandname = UCase(curdat)
                 '**************************************
-                If extension = "EMAILCOM" Then
+                If commandname = "EMAILCOM" Then
                     'ELIMINATE EXCESS CHAR/STRINGS IN EMAILCOM
                     For op = 1 To Len(RichTextBox1.Text()) Step 1
                         If Mid(RichTextBox1.Text, op, 1) = vbCr Or Mid(RichTextBox1.Text, op, 1) = vbLf Then
@@ -856,7 +849,7 @@ moveend:
                             RichTextBox1.Text() = Mid(RichTextBox1.Text, 1, op - 1)
                         End If
                     Next op
-                ElseIf extension = "COMMANDFILE" Then
+                ElseIf commandname = "COMMANDFILE" Then
                     'ELIMINATE EXCESS CHAR/STRINGS IN COMMANDFILE
                     For op = 1 To Len(RichTextBox1.Text()) Step 1
                         If Mid(RichTextBox1.Text, op, 1) = vbCr Or Mid(RichTextBox1.Text, op, 1) = vbLf Then
@@ -866,7 +859,7 @@ moveend:
                             RichTextBox1.Text() = Mid(RichTextBox1.Text, 1, op - 1)
                         End If
                     Next op
-                ElseIf extension = "SOUNDCOM" Then
+                ElseIf commandname = "SOUNDCOM" Then
                     'ELIMINATE EXCESS CHAR/STRINGS IN SOUNDCOM
                     For op = 1 To Len(RichTextBox1.Text()) Step 1
                         If Mid(RichTextBox1.Text, op, 1) = vbCr Or Mid(RichTextBox1.Text, op, 1) = vbLf Then
@@ -876,7 +869,7 @@ moveend:
                             RichTextBox1.Text() = Mid(RichTextBox1.Text, 1, op - 1)
                         End If
                     Next op
-                ElseIf extension = "INTERNETCOM" Then
+                ElseIf commandname = "INTERNETCOM" Then
                     'ELIMINATE EXCESS CHAR/STRINGS IN INTERNETCOM
                     For op = 1 To Len(RichTextBox1.Text()) Step 1
                         If Mid(RichTextBox1.Text, op, 1) = vbCr Or Mid(RichTextBox1.Text, op, 1) = vbLf Then
@@ -890,8 +883,8 @@ moveend:
                 '*******************************************************
                 'Response condition #0
 
-                If suchlux = 0 Then
-                    ' suchlux = 0 means both entries are non-empty and neither starts with a label
+                If refusal = 0 Then
+                    ' refusal = 0 means both entries are non-empty and neither starts with a label
                     ' word.
                     FileOpen(1, CurDir() & "\identity\curcat.bal", OpenMode.Input)
                     Input(1, curdat)
@@ -945,23 +938,23 @@ moveend:
             Case "Delete Record"
 
                 'for statement to look at text of item in listbox2.selecteditem.
-                suchlux = 0
+                refusal = 0
                 'this code block ensures some kind of selection is made before the delete routine is invoked.
                 If ListBox2.SelectedItem = "User Selection:" Or ListBox2.SelectedItem = "Response:" Then
                     ' The "User Selection:" and "Response:" rows are headings in the list, not
                     ' record text, so they cannot identify a pair.
                     MsgBox("Select the Selection/Response combination you want to delete by choosing the actual user selection or response text.")
-                    suchlux = 1
+                    refusal = 1
                 End If
 
                 ' With no selection, SelectedItem is Nothing, and Nothing compares equal to ""
                 ' here, so this also catches an empty selection.
                 If ListBox2.SelectedItem = "" Then
                     MsgBox("Select the item you wish to delete from the Responses List")
-                    suchlux = 1
+                    refusal = 1
                 End If
 
-                If suchlux = 0 Then
+                If refusal = 0 Then
                     FileOpen(1, CurDir() & "\identity\curcat.bal", OpenMode.Input)
                     Input(1, curdat)
                     curdat = Replace(curdat, "#'#", Chr(34))
@@ -1013,7 +1006,7 @@ moveend:
                                 PrintLine(2, Chr(34) + hold1 + Chr(34))
                                 permdat = Replace(permdat, Chr(34), "#'#")
                                 PrintLine(2, Chr(34) + permdat + Chr(34))
-                                suchlux = 3
+                                refusal = 3
                             End If
                         Else
                             hold1 = Replace(hold1, Chr(34), "#'#")
@@ -1052,7 +1045,7 @@ moveend:
                     Input(6, seg)
                     FileClose(6)
                     If seg = "On" Then
-                        our1.PlaySoundFile(CurDir() + "\Identity\choice.wav")
+                        soundplayer.PlaySoundFile(CurDir() + "\Identity\choice.wav")
                     End If
                 End If
                 response2 = MsgBox(message, style1, title1)
@@ -1078,7 +1071,7 @@ moveend:
                         Input(6, seg)
                         FileClose(6)
                         If seg = "On" Then
-                            our1.PlaySoundFile(CurDir() + "\Identity\opcancel.wav")
+                            soundplayer.PlaySoundFile(CurDir() + "\Identity\opcancel.wav")
                         End If
                     End If
                     MsgBox("Operation Cancelled")
@@ -1086,10 +1079,10 @@ moveend:
                 quesans()
                 '***************************************************************************
             Case "Edit Record"
-                suchlux = 0
+                refusal = 0
                 'Response Condition #1
                 If ListBox2.SelectedItem = "User Selection:" Or ListBox2.SelectedItem = "Response:" Then
-                    ' The heading rows cannot be edited. suchlux = 1 skips the lookup below.
+                    ' The heading rows cannot be edited. refusal = 1 skips the lookup below.
                     FileOpen(12, CurDir() + "\identity\seg.bal", OpenMode.Input)
                     Input(12, seg)
                     FileClose(12)
@@ -1098,11 +1091,11 @@ moveend:
                         Input(6, seg)
                         FileClose(6)
                         If seg = "On" Then
-                            our1.PlaySoundFile(CurDir() + "\Identity\assistant.wav")
+                            soundplayer.PlaySoundFile(CurDir() + "\Identity\assistant.wav")
                         End If
                     End If
                     MsgBox("Select the User Selection/Response combination you want to edit by choosing the actual user selection or response text.")
-                    suchlux = 1
+                    refusal = 1
                 End If
                 'Response Condition #2
                 If ListBox2.SelectedItem = "" Then
@@ -1115,14 +1108,14 @@ moveend:
                         Input(6, seg)
                         FileClose(6)
                         If seg = "On" Then
-                            our1.PlaySoundFile(CurDir() + "\Identity\eat.wav")
+                            soundplayer.PlaySoundFile(CurDir() + "\Identity\eat.wav")
                         End If
                     End If
                     MsgBox("Select the item you wish to edit from the Responses List")
-                    suchlux = 1
+                    refusal = 1
                 End If
 
-                If suchlux = 0 Then
+                If refusal = 0 Then
                     FileOpen(1, CurDir() & "\identity\curcat.bal", OpenMode.Input)
                     Input(1, curdat)
                     curdat = Replace(curdat, "#'#", Chr(34))
@@ -1219,14 +1212,14 @@ moveend:
 2000:
             ' Opens Form3 as a new-password dialog, showing both text boxes and both labels.
             Case "Create Lab Password"
-                Dim Form2 As Form3
-                Form2 = New Form3
-                Form2.Text = "New Password"
-                Form2.TextBox1.Show()
-                Form2.TextBox2.Show()
-                Form2.Label1.Show()
-                Form2.Label2.Show()
-                Form2.Show()
+                Dim passworddialog As Form3
+                passworddialog = New Form3
+                passworddialog.Text = "New Password"
+                passworddialog.TextBox1.Show()
+                passworddialog.TextBox2.Show()
+                passworddialog.Label1.Show()
+                passworddialog.Label2.Show()
+                passworddialog.Show()
                 ' Jumps straight to the end of the Sub.
                 GoTo 1000
                 '*************************************************************************

@@ -8,36 +8,33 @@ Partial Public Class Form2
     Private Sub quesans()
         ' Cleared first so repeated calls do not append duplicate pairs.
         ListBox2.Items.Clear()
-        Dim s As String
-        Dim question As String
+        Dim curcat As String
         FileOpen(1, CurDir() & "\identity\curcat.bal", OpenMode.Input)
-        Input(1, s)
+        Input(1, curcat)
         ' Saved text stores double quotes as "#'#"; this restores them.
-        s = Replace(s, "#'#", Chr(34))
+        curcat = Replace(curcat, "#'#", Chr(34))
         FileClose(1)
-        FileOpen(1, CurDir() & "\Identity\" & s & "\ansfiles", OpenMode.Input)
-        Dim response As String
-        Dim f As String
+        FileOpen(1, CurDir() & "\Identity\" & curcat & "\ansfiles", OpenMode.Input)
+        Dim ansfile As String
+        Dim field As String
         While Not EOF(1)
-            Input(1, response)
-            question = Replace(question, "#'#", Chr(34))
+            Input(1, ansfile)
             ' Only entries whose first eight characters are PERM.BAL, in any case, are read as
             ' answer files.
-            If UCase(Mid(response, 1, 8)) = "PERM.BAL" Then
-                question = response
+            If UCase(Mid(ansfile, 1, 8)) = "PERM.BAL" Then
                 Try
-                    FileOpen(2, CurDir() & "\Identity\" & s & "\" & question, OpenMode.Input)
+                    FileOpen(2, CurDir() & "\Identity\" & curcat & "\" & ansfile, OpenMode.Input)
                     While Not EOF(2)
-                        Input(2, f)
-                        f = Replace(f, "#'#", Chr(34))
+                        Input(2, field)
+                        field = Replace(field, "#'#", Chr(34))
                         ListBox2.Items.Add("User Selection:")
-                        ListBox2.Items.Add(f)
+                        ListBox2.Items.Add(field)
                         ListBox2.Items.Add("Response:")
                         ' Each pair is two reads, selection then response; a missing response
                         ' throws into the Catch.
-                        Input(2, f)
-                        f = Replace(f, "#'#", Chr(34))
-                        ListBox2.Items.Add(f)
+                        Input(2, field)
+                        field = Replace(field, "#'#", Chr(34))
+                        ListBox2.Items.Add(field)
                     End While
                     FileClose(2)
                 Catch ex As Exception
