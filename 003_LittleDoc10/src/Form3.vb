@@ -70,13 +70,13 @@ Public Class Form3
         If Me.Text = "Identity Information" Then
             If TextBox1.Text <> "" And TextBox2.Text <> "" Then
                 FileOpen(1, CurDir & "\Identity\idlabels.bal", OpenMode.Output)
-                TextBox1.Text = Replace(TextBox1.Text, Chr(34), "#'#", 1, , 0)
+                TextBox1.Text = Replace(TextBox1.Text, Chr(34), "#'#")
                 PrintLine(1, Chr(34) & TextBox1.Text & Chr(34))
-                TextBox1.Text = Replace(TextBox1.Text, "#'#", Chr(34), 1, , 0)
+                TextBox1.Text = Replace(TextBox1.Text, "#'#", Chr(34))
 
-                TextBox2.Text = Replace(TextBox2.Text, Chr(34), "#'#", 1, , 0)
+                TextBox2.Text = Replace(TextBox2.Text, Chr(34), "#'#")
                 PrintLine(1, Chr(34) & TextBox2.Text & Chr(34))
-                TextBox2.Text = Replace(TextBox2.Text, "#'#", Chr(34), 1, , 0)
+                TextBox2.Text = Replace(TextBox2.Text, "#'#", Chr(34))
 
                 FileClose(1)
                 MsgBox("Identity updated. Restart application for changes to take effect.")
@@ -100,7 +100,7 @@ Public Class Form3
         If Me.Text = "Password" Then
             FileOpen(1, CurDir & "\Identity\ltech.bal", OpenMode.Input)
             Input(1, strPass)
-            strPass = Replace(strPass, "#'#", Chr(34), 1, , 0)
+            strPass = Replace(strPass, "#'#", Chr(34))
             FileClose(1)
             If PasswordHash(TextBox1.Text, strPass) = strPass Then
                 Dim frm As New Form2
@@ -127,7 +127,7 @@ Public Class Form3
                 TextBox1.Text = "Anonymous"
             End If
             FileOpen(1, CurDir & "\Identity\user.bal", OpenMode.Output)
-            TextBox1.Text = Replace(TextBox1.Text, Chr(34), "#'#", 1, , 0)
+            TextBox1.Text = Replace(TextBox1.Text, Chr(34), "#'#")
             PrintLine(1, TextBox1.Text)
             FileClose(1)
 

@@ -76,7 +76,6 @@ Public Class Form5
             FileOpen(1, CurDir() + "\identity\tempsort", OpenMode.Output)
             FileClose(1)
             FileOpen(1, CurDir() + "\identity\" + curcat + "\ansfiles", OpenMode.Input)
-            Dim x As Integer
             Do While Not EOF(1)
                 Dim ansFile As String
                 Input(1, ansFile)
@@ -102,18 +101,12 @@ Public Class Form5
                             PrintLine(3, """" + qu + """")
                             PrintLine(3, """" + an + """")
                             FileClose(3)
-                            x = 1
                         End If
                     Loop
                     FileClose(2)
-                    x = 0
                 Next
-                Dim ansfilepath1 As String
-                ansfilepath1 = CurDir() + "\identity\tempsort"
-                Dim ansfilepath2 As String
-                ansfilepath2 = CurDir() + "\identity\" + curcat + "\" + ansFile
                 ' The answer file is overwritten with the reordered copy.
-                System.IO.File.Copy(ansfilepath1, ansfilepath2, True)
+                System.IO.File.Copy(CurDir() + "\identity\tempsort", CurDir() + "\identity\" + curcat + "\" + ansFile, True)
                 FileOpen(3, CurDir() + "\identity\tempsort", OpenMode.Output)
                 FileClose(3)
             Loop
